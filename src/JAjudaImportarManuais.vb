@@ -1,0 +1,28 @@
+Public Class JAjudaImportarManuais
+    Public Sub PopulateForm(ByVal Programa As Services.TipoPrograma)
+
+        Dim url As String = Web.HttpContext.Current.Request.UrlReferrer.GetLeftPart(UriPartial.Path)
+
+        Dim existePath As Integer = url.LastIndexOf("/")
+
+        If existePath < 0 Then
+            Exit Sub
+        End If
+
+        Dim novoUrl = url.Substring(0, existePath)
+
+        Dim pdf As String = ""
+        If Programa = Services.TipoPrograma.SASE Then
+            ' The millisecond value (0–999) changes the URL so a cached copy is not reused.
+            pdf = novoUrl + "/Manuais/ASE_manuais_escolares.pdf?v=" & DateTime.Now.Millisecond
+        Else
+            pdf = novoUrl + "/Manuais/Importar_Manuais_Escolares_Alunos.pdf?v=" & DateTime.Now.Millisecond
+        End If
+
+        HtmlBox1.Url = pdf
+    End Sub
+
+    Private Sub btImprimir_Click(sender As Object, e As EventArgs) Handles btImprimir.Click
+        HtmlBox1.Print()
+    End Sub
+End Class
