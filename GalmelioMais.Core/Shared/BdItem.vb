@@ -1,0 +1,21 @@
+Imports System.ComponentModel
+
+Namespace GalmelioMais.Core.Shared
+
+    ''' <summary>
+    ''' As bases de dados a que SQL.Q / SQL.X se ligam; o nome da ligação está no App.config.
+    ''' </summary>
+    Public Enum BdItem
+        <Description("DALIDENT")> IsConnection
+        <Description("DALSASE")> IsCandidatura
+    End Enum
+
+    ''' <summary>
+    ''' O tipo do ficheiro enviado ao utilizador.
+    ''' </summary>
+    Public Enum DownloadContentType
+        <Description("application/pdf")> Pdf
+        <Description("application/vnd.ms-excel")> Excel
+    End Enum
+
+End Namespace

@@ -1,0 +1,1 @@
+' Replacement for SubSonic 2 (query builder and ActiveRecord), over Npgsql.
