@@ -1,12 +1,12 @@
-Imports InovarMais.Core.Extensions.Collections
+Imports GalmelioMais.Core.Extensions.Collections
 Imports System.Collections.Generic
-Imports InovarMais.Core.Web.Style
+Imports GalmelioMais.Core.Web.Style
 Imports System.Text
 Imports Gizmox.WebGUI.Forms
 Imports ManuaisEscolares.Models
 
 Public Class GrupoManuaisControl
-  Inherits InovarMais.Core.Web.UserControlBase
+  Inherits GalmelioMais.Core.Web.UserControlBase
 
 #Region "Properties"
   Private _Lista As List(Of Manual)
@@ -268,7 +268,7 @@ Public Class GrupoManuaisControl
     Dim jan As New JEditarManual()
     jan.dto = U
     jan.Novo = False
-    jan.PopulateForm(DadosInfoJan.Prog, U, DicEscolas, DicAnosEscolares, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaInovar)
+    jan.PopulateForm(DadosInfoJan.Prog, U, DicEscolas, DicAnosEscolares, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio)
 
     ' After the editor saves, the main control is told so it can react.
     AddHandler jan.GravouDados, AddressOf EditarManClosed
@@ -304,7 +304,7 @@ Public Class GrupoManuaisControl
     Dim jan As New JEditarManual()
     jan.dto = U
     jan.Novo = False
-    jan.PopulateForm(DadosInfoJan.Prog, U, DicEscolas, DicAnosEscolares, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaInovar)
+    jan.PopulateForm(DadosInfoJan.Prog, U, DicEscolas, DicAnosEscolares, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio)
     AddHandler jan.GravouDados, AddressOf EditarManClosed
     jan.ShowDialog()
 

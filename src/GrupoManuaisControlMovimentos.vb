@@ -1,6 +1,6 @@
-Imports InovarMais
-Imports InovarMais.Core
-Imports InovarMais.Core.Web.Style
+Imports GalmelioMais
+Imports GalmelioMais.Core
+Imports GalmelioMais.Core.Web.Style
 Imports Gizmox.WebGUI.Forms
 
 Public Class GrupoManuaisControlMovimentos
@@ -37,8 +37,8 @@ Public Class GrupoManuaisControlMovimentos
                 .Enabled = False
             End With
             ' * Escola
-            Dim NomeEscola As String = InovarMais.Core.Extensions.Collections.Dictionaries.Try(DicEscolas, dto.IDEscola, "")
-            Dim NomeAnoEscolar As String = InovarMais.Core.Extensions.Collections.Dictionaries.Try(DicAnosEscolares, dto.Fk_AnoEscolar, "")
+            Dim NomeEscola As String = GalmelioMais.Core.Extensions.Collections.Dictionaries.Try(DicEscolas, dto.IDEscola, "")
+            Dim NomeAnoEscolar As String = GalmelioMais.Core.Extensions.Collections.Dictionaries.Try(DicAnosEscolares, dto.Fk_AnoEscolar, "")
             ' The -PROF and -REC suffixes are added only when the grade name is found. An unknown
             ' grade stays blank with no suffix.
             If NomeAnoEscolar <> "" Then
@@ -111,7 +111,7 @@ Public Class GrupoManuaisControlMovimentos
         ' Stock is recalculated on close rather than after ShowDialog returns.
         AddHandler f.FormClosed, AddressOf RegManClosed
         ' obter EscolaNome
-        Dim EscolaNome As String = InovarMais.Core.Extensions.Collections.Dictionaries.Try(DicEscolas, man.IDEscola, "")
+        Dim EscolaNome As String = GalmelioMais.Core.Extensions.Collections.Dictionaries.Try(DicEscolas, man.IDEscola, "")
         f.PopulateForm(man, EscolaNome)
         f.ShowDialog()
     End Sub
@@ -175,7 +175,7 @@ Public Class GrupoManuaisControlMovimentos
         Dim f As New JLstRegistoManEntradaSaida
         AddHandler f.FormClosed, AddressOf RegManClosed
         ' obter EscolaNome
-        Dim EscolaNome As String = InovarMais.Core.Extensions.Collections.Dictionaries.Try(DicEscolas, man.IDEscola, "")
+        Dim EscolaNome As String = GalmelioMais.Core.Extensions.Collections.Dictionaries.Try(DicEscolas, man.IDEscola, "")
         f.PopulateForm(man, EscolaNome)
         f.ShowDialog()
     End Sub

@@ -1,5 +1,5 @@
 Imports Gizmox.WebGUI.Forms
-Imports InovarMais.Core.Web
+Imports GalmelioMais.Core.Web
 Imports ManuaisEscolares.Services
 
 Public Class JEditarManualGeral

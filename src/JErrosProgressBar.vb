@@ -1,5 +1,5 @@
-Imports InovarMais.Core.Shared
-Imports InovarMais.Core.Web
+Imports GalmelioMais.Core.Shared
+Imports GalmelioMais.Core.Web
 
 Public Class JErrosProgressBar
 

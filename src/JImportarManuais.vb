@@ -12,7 +12,7 @@ Imports ManuaisEscolares.Models
 
 
 Public Class JImportarManuais
-    Inherits InovarMais.Core.Web.FormBase
+    Inherits GalmelioMais.Core.Web.FormBase
 
     Dim sManuais As New ManuaisGeral
     Public lst As New List(Of Models.Manual)

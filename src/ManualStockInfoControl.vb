@@ -1,7 +1,7 @@
 Imports Gizmox.WebGUI.Forms
 
 Public Class ManualStockInfoControl
-  Inherits MilaLia.Core.Web.UserControlBase
+  Inherits GalmelioMais.Core.Web.UserControlBase
 
 #Region " Instancias "
   

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MovimentosStockManuais
-    Inherits InovarMais.Core.Web.UserControlBase
+    Inherits GalmelioMais.Core.Web.UserControlBase
     
     Friend WithEvents dgtDescricao As Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn
     Private components As System.ComponentModel.IContainer

@@ -1,18 +1,18 @@
 Imports System.Drawing
 Imports Gizmox.WebGUI.Common
 Imports Gizmox.WebGUI.Forms
-Imports InovarMais.Core
+Imports GalmelioMais.Core
 Imports ManuaisEscolares.Services
 Imports ManuaisEscolares.Models
-Imports InovarMais.Core.Web
-Imports InovarMais.Core.Extensions.Collections
+Imports GalmelioMais.Core.Web
+Imports GalmelioMais.Core.Extensions.Collections
 
 ''' <summary>
 ''' Lists textbook groups by ISBN and year, and shows dated stock movements either for a whole group
 ''' or for one manual chosen inside it.
 ''' </summary>
 Public Class MovimentosStockManuais
-    Inherits InovarMais.Core.Web.UserControlBase
+    Inherits GalmelioMais.Core.Web.UserControlBase
 
     Dim inicio As Boolean
     Dim dic As Dictionary(Of Integer, List(Of ManuaisAlunos))

@@ -1,4 +1,4 @@
-Imports MilaLia.Core.Extensions
+Imports GalmelioMais.Core.Extensions
 
 Public Class MyMsg
     ''' <summary>

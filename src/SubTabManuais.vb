@@ -1,5 +1,5 @@
 Public Class SubTabManuais
-    Inherits InovarMais.Core.Web.UserControlBase
+    Inherits GalmelioMais.Core.Web.UserControlBase
 
     Public loadedMan As Boolean = False
     Public loadedStock As Boolean = False
@@ -45,14 +45,14 @@ Public Class SubTabManuais
                 If Me.loadedMan = True Then
                     Exit Sub
                 End If
-                Dim DadosInfoJan1 As New Models.DadosInformativosJanela(DadosInfoJan.Prog, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaInovar, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.AnoEconomico, Nothing, Nothing)
+                Dim DadosInfoJan1 As New Models.DadosInformativosJanela(DadosInfoJan.Prog, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.AnoEconomico, Nothing, Nothing)
                 TabManuaisEscolares1.PopulateForm(DadosInfoJan1)
                 Me.loadedMan = True
             Case TabMovimentos.Text
                 If Me.loadedStock = True Then
                     Exit Sub
                 End If
-                Dim DadosInfoJan2 As New Models.DadosInformativosJanela(DadosInfoJan.Prog, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaInovar, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.AnoEconomico, Nothing, Nothing)
+                Dim DadosInfoJan2 As New Models.DadosInformativosJanela(DadosInfoJan.Prog, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.AnoEconomico, Nothing, Nothing)
                 MovimentosStockManuais1.PopulateForm(DadosInfoJan.AnoLetivo)
                 Me.loadedStock = True
         End Select

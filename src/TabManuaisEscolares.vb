@@ -1,9 +1,9 @@
 Imports System.Drawing
 Imports Gizmox.WebGUI.Forms
-Imports MilaLia.Core.Extensions.Collections
+Imports GalmelioMais.Core.Extensions.Collections
 
 Public Class TabManuaisEscolares
-    Inherits MilaLia.Core.Web.UserControlBase
+    Inherits GalmelioMais.Core.Web.UserControlBase
     Dim inicio As Boolean
     Dim dic As Dictionary(Of Integer, Integer)
     Dim dcDatas As Dictionary(Of String, String) = New Dictionary(Of String, String)
@@ -350,7 +350,7 @@ Public Class TabManuaisEscolares
         ' reference year.
         ManualEscolhido = JDadosEscola.dto
         ' New manuals are offered DTEscolasAtivas. Editing an existing one passes DTEscolas.
-        JDadosEscola.PopulateForm(DadosInfoJan.Prog, manual, DTTAnosEscolares, DTEscolasAtivas, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaInovar)
+        JDadosEscola.PopulateForm(DadosInfoJan.Prog, manual, DTTAnosEscolares, DTEscolasAtivas, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio)
         ' Reload happens only when the dialog raises GravouDados.
         AddHandler JDadosEscola.GravouDados, AddressOf EditarManClosed
         JDadosEscola.ShowDialog()
@@ -453,7 +453,7 @@ Public Class TabManuaisEscolares
 
         If jan.Gravou Then
             Dim bytes As Byte() = CriarExcel(jan.Opcao)
-            Me.SendFile(bytes, "Manuais" & ".xls", MilaLia.Core.Shared.DownloadContentType.excel)
+            Me.SendFile(bytes, "Manuais" & ".xls", GalmelioMais.Core.Shared.DownloadContentType.excel)
         End If
 
     End Sub
@@ -613,7 +613,7 @@ Public Class TabManuaisEscolares
 
 
         Dim JDadosEscola As New JEditarManualGeral
-        JDadosEscola.PopulateForm(DadosInfoJan.Prog, MLinha, DTTAnosEscolares, DTEscolas, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaInovar)
+        JDadosEscola.PopulateForm(DadosInfoJan.Prog, MLinha, DTTAnosEscolares, DTEscolas, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio)
         AddHandler JDadosEscola.GravouDados, AddressOf EditarManClosed
         JDadosEscola.ShowDialog()
         Return True

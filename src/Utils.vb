@@ -261,7 +261,7 @@ Public Class Utils
         ' Uses Windows integrated security, so the test runs as the process identity.
         CNN_Str = "Data Source=" & Servidor & "; Database=" & Bd & "; Integrated Security=true;"
 
-        Return MilaLia.Core.SQL.CanConnectTo(CNN_Str)
+        Return GalmelioMais.Core.SQL.CanConnectTo(CNN_Str)
     End Function
 
     ''' <summary>
@@ -279,7 +279,7 @@ Public Class Utils
                 If CNN_StrSASE = "" Then
                     Return False
                 Else
-                    Return MilaLia.Core.SQL.CanConnectTo(CNN_StrSASE)
+                    Return GalmelioMais.Core.SQL.CanConnectTo(CNN_StrSASE)
                 End If
             End If
         Catch ex As Exception

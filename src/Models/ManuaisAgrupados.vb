@@ -1,4 +1,4 @@
-Imports InovarMais.Core.Extensions.Collections
+Imports GalmelioMais.Core.Extensions.Collections
 Namespace Models
     ''' <summary>
     ''' Groups a flat list of manuals by ISBN and reference school year. The filter methods give

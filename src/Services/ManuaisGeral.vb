@@ -1,11 +1,11 @@
 Imports ManuaisEscolares.Models
-Imports LorroTix
-Imports LorroTix.DALIDENT
-Imports LorroTix.DALSASE
-Imports MilaLia.Core.[Shared]
-Imports MilaLia.Core
-Imports MilaLia.Core.Extensions.Data
-Imports MilaLia.Core.Extensions.Collections
+Imports GalmelioDal
+Imports GalmelioDal.DALIDENT
+Imports GalmelioDal.DALSASE
+Imports GalmelioMais.Core.[Shared]
+Imports GalmelioMais.Core
+Imports GalmelioMais.Core.Extensions.Data
+Imports GalmelioMais.Core.Extensions.Collections
 Imports SubSonic
 
 Namespace Services
