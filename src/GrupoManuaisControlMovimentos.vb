@@ -132,7 +132,7 @@ Public Class GrupoManuaisControlMovimentos
         ' carregar db
         Dim ManBL As New Services.ManuaisGeral
         ReportingHelper.Reporting_GestaoStock_IdManualEscolarAnoLetivo = Man.ID_ManualEscolarAnoLetivo
-        Dim DicMovs As Dictionary(Of Date, List(Of Models.InfoManuaisStock)) = ManBL.DevMovimentos(Man)
+        Dim DicMovs As Dictionary(Of Date, List(Of Models.InfoManuaisStock)) = ManBL.GetManuaisStock(Man)
         Dim SomaAteHoje As Double
         ' Stock is all entries minus all exits across every date. An empty result gives 0.
         Dim Saidas = Aggregate x In DicMovs Into Sum(Aggregate y In x.Value Into Sum(y.QtSaida))

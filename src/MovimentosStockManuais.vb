@@ -216,7 +216,7 @@ Public Class MovimentosStockManuais
 
         ReportingHelper.Reporting_GestaoStock_IdManualEscolarAnoLetivo = Man.ID_ManualEscolarAnoLetivo
 
-        Dim dic As Dictionary(Of Date, List(Of ManuaisEscolares.Models.InfoManuaisStock)) = sManuais.DevMovimentos(Man)
+        Dim dic As Dictionary(Of Date, List(Of ManuaisEscolares.Models.InfoManuaisStock)) = sManuais.GetManuaisStock(Man)
         FillLVStock(dic)
     End Sub
 

@@ -410,13 +410,13 @@ Partial Public Class ManuaisGeral
         Dim rgman As Dictionary(Of DateTime, List(Of InfoManuaisStock))
 
         For Each Man As Manual In LstMan
-            rgman = DevMovimentos(Man)
+            rgman = GetManuaisStock(Man)
             For Each kvp As KeyValuePair(Of DateTime, List(Of InfoManuaisStock)) In rgman
                 Dim dt As DateTime = kvp.Key
                 Dim lst As List(Of InfoManuaisStock) = kvp.Value
                 If Not rval.ContainsKey(dt) Then
                     ' The first list seen for a date is stored as it is, so later AddRange calls
-                    ' extend that same list object returned by DevMovimentos.
+                    ' extend that same list object returned by GetManuaisStock.
                     rval.Add(dt, lst)
                 Else
                     rval(dt).AddRange(lst)
