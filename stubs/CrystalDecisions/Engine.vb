@@ -1,1 +1,220 @@
 ' Stand-in for the Crystal Reports engine: writes the report's title and rows as a plain PDF.
+' CrystalDecisions.CrystalReports.Engine: the report document and the parts of it the module sets.
+' The report layout (.rpt) is not read: the title comes from the "Titulo" formula and the body lists
+' the rows of the report's data source.
+
+Imports System.ComponentModel
+Imports System.Data
+Imports System.IO
+Imports CrystalDecisions.Shared
+
+Namespace CrystalDecisions.CrystalReports.Engine
+
+    ''' <summary>A report: data source tables, formula fields and sections, exported as a PDF.</summary>
+    Public Class ReportDocument
+        Inherits Component
+
+        ''' <summary>Title shown when the report's "Titulo" formula is not set.</summary>
+        Private Const TituloPorOmissao As String = "Erros"
+
+        Private ReadOnly _database As New Database()
+        Private ReadOnly _dataDefinition As New DataDefinition()
+        Private ReadOnly _reportDefinition As New ReportDefinition()
+
+        Public ReadOnly Property Database As Database
+            Get
+                Return _database
+            End Get
+        End Property
+
+        Public ReadOnly Property DataDefinition As DataDefinition
+            Get
+                Return _dataDefinition
+            End Get
+        End Property
+
+        Public ReadOnly Property ReportDefinition As ReportDefinition
+            Get
+                Return _reportDefinition
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Writes the report as a new stream, positioned at its start, that stays usable after the
+        ''' report is disposed. Only PortableDocFormat is written.
+        ''' </summary>
+        Public Function ExportToStream(formatType As ExportFormatType) As Stream
+            If formatType <> ExportFormatType.PortableDocFormat Then
+                Throw New NotSupportedException("Only PortableDocFormat is written by this report engine.")
+            End If
+            Dim pdf As New PdfTextDocument(Titulo())
+            For Each tabela As Table In _database.Tables
+                If tabela.DataSource IsNot Nothing Then
+                    For Each linha As DataRow In tabela.DataSource.Rows
+                        If linha.RowState <> DataRowState.Deleted Then pdf.AddBlock(TextoDaLinha(linha))
+                    Next
+                End If
+            Next
+            Return New MemoryStream(pdf.ToBytes(), False)
+        End Function
+
+        ''' <summary>The "Titulo" formula's value: its text is a string literal, shown without the quotes.</summary>
+        Private Function Titulo() As String
+            Dim formula As FormulaFieldDefinition = _dataDefinition.FormulaFields.Find("Titulo")
+            If formula Is Nothing OrElse formula.Text Is Nothing OrElse formula.Text.Trim() = "" Then
+                Return TituloPorOmissao
+            End If
+            Dim t As String = formula.Text.Trim()
+            If t.Length >= 2 AndAlso (t(0) = "'"c OrElse t(0) = """"c) AndAlso t(t.Length - 1) = t(0) Then
+                t = t.Substring(1, t.Length - 2)
+            End If
+            Return t
+        End Function
+
+        ''' <summary>
+        ''' A row's text: its non-empty values (empty text, DBNull and numeric zero count as empty).
+        ''' One value is shown as it is; several are shown one per line as "Column: value".
+        ''' </summary>
+        Private Shared Function TextoDaLinha(linha As DataRow) As String
+            Dim valores As New List(Of KeyValuePair(Of String, String))
+            For Each coluna As DataColumn In linha.Table.Columns
+                Dim v As Object = linha(coluna)
+                If v Is Nothing OrElse v Is DBNull.Value Then Continue For
+                Select Case Type.GetTypeCode(v.GetType())
+                    Case TypeCode.SByte, TypeCode.Byte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32,
+                         TypeCode.Int64, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                        If Convert.ToDouble(v) = 0 Then Continue For
+                End Select
+                Dim s As String = Convert.ToString(v)
+                If s.Trim() = "" Then Continue For
+                valores.Add(New KeyValuePair(Of String, String)(coluna.ColumnName, s))
+            Next
+            If valores.Count = 1 Then Return valores(0).Value
+            Dim partes As New List(Of String)
+            For Each kv In valores
+                partes.Add(kv.Key & ": " & kv.Value)
+            Next
+            Return String.Join(vbLf, partes)
+        End Function
+    End Class
+
+    ''' <summary>The base of a typed report class; the typed class names its embedded layout.</summary>
+    Public Class ReportClass
+        Inherits ReportDocument
+
+        Public Overridable Property ResourceName As String
+        Public Overridable Property NewGenerator As Boolean
+        Public Overridable Property FullResourceName As String
+    End Class
+
+    Public Class Database
+        Private ReadOnly _tables As New Tables()
+
+        Public ReadOnly Property Tables As Tables
+            Get
+                Return _tables
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The report's tables by position. Without the layout their number is not known, so a table exists once asked for.</summary>
+    Public Class Tables
+        Implements IEnumerable(Of Table)
+
+        Private ReadOnly _items As New List(Of Table)
+
+        Default Public ReadOnly Property Item(index As Integer) As Table
+            Get
+                If index < 0 Then Throw New ArgumentOutOfRangeException(NameOf(index))
+                While _items.Count <= index
+                    _items.Add(New Table())
+                End While
+                Return _items(index)
+            End Get
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator(Of Table) Implements IEnumerable(Of Table).GetEnumerator
+            Return _items.GetEnumerator()
+        End Function
+
+        Private Function GetEnumeratorObj() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
+    End Class
+
+    Public Class Table
+        Friend Property DataSource As DataTable
+
+        Public Sub SetDataSource(dataTable As DataTable)
+            DataSource = dataTable
+        End Sub
+    End Class
+
+    Public Class DataDefinition
+        Private ReadOnly _formulaFields As New FormulaFieldDefinitions()
+
+        Public ReadOnly Property FormulaFields As FormulaFieldDefinitions
+            Get
+                Return _formulaFields
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The report's formulas by name (not case-sensitive). Without the layout a formula exists once asked for.</summary>
+    Public Class FormulaFieldDefinitions
+        Private ReadOnly _items As New Dictionary(Of String, FormulaFieldDefinition)(StringComparer.OrdinalIgnoreCase)
+
+        Default Public ReadOnly Property Item(name As String) As FormulaFieldDefinition
+            Get
+                Dim f As FormulaFieldDefinition = Nothing
+                If Not _items.TryGetValue(name, f) Then
+                    f = New FormulaFieldDefinition()
+                    _items.Add(name, f)
+                End If
+                Return f
+            End Get
+        End Property
+
+        Friend Function Find(name As String) As FormulaFieldDefinition
+            Dim f As FormulaFieldDefinition = Nothing
+            _items.TryGetValue(name, f)
+            Return f
+        End Function
+    End Class
+
+    Public Class FormulaFieldDefinition
+        ''' <summary>The formula's source text, e.g. 'Erros' for a string literal.</summary>
+        Public Property Text As String
+    End Class
+
+    Public Class ReportDefinition
+        Private ReadOnly _sections As New Sections()
+
+        Public ReadOnly Property Sections As Sections
+            Get
+                Return _sections
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The report's sections by position. Without the layout a section exists once asked for.</summary>
+    Public Class Sections
+        Private ReadOnly _items As New List(Of Section)
+
+        Default Public ReadOnly Property Item(index As Integer) As Section
+            Get
+                If index < 0 Then Throw New ArgumentOutOfRangeException(NameOf(index))
+                While _items.Count <= index
+                    _items.Add(New Section())
+                End While
+                Return _items(index)
+            End Get
+        End Property
+    End Class
+
+    Public Class Section
+        Friend Sub New()
+        End Sub
+    End Class
+
+End Namespace

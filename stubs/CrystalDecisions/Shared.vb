@@ -1,0 +1,16 @@
+' Stand-in for the Crystal Reports engine: writes the report's title and rows as a plain PDF.
+' CrystalDecisions.Shared: the export format and the options type the report's designer file names.
+
+Namespace CrystalDecisions.Shared
+
+    ''' <summary>Formats ReportDocument.ExportToStream can be asked for. The stand-in writes PDF only.</summary>
+    Public Enum ExportFormatType
+        NoFormat = 0
+        PortableDocFormat = 5
+    End Enum
+
+    ''' <summary>Named by the cached report's ToolboxBitmap attribute only.</summary>
+    Public Class ExportOptions
+    End Class
+
+End Namespace
