@@ -1,0 +1,33 @@
+' Parte do GalmelioMais.Core.Web: UserControlBase, a base dos painéis do programa, sobre o UserControl do
+' Visual WebGUI: identificador e envio de ficheiros.
+Imports System.IO
+Imports System.Threading
+Imports GalmelioMais.Core.Shared
+
+Namespace GalmelioMais.Core.Web
+
+    Public Class UserControlBase
+        Inherits Gizmox.WebGUI.Forms.UserControl
+
+        Private Shared _ultimoId As Long
+        Private ReadOnly _id As Long = Interlocked.Increment(_ultimoId)
+
+        ''' <summary>Identifica esta instância (único no programa).</summary>
+        Public ReadOnly Property ID As Long
+            Get
+                Return _id
+            End Get
+        End Property
+
+        ''' <summary>Entrega o ficheiro ao utilizador, como uma transferência do browser (ver Downloads).</summary>
+        Public Sub SendFile(bytes As Byte(), fileName As String, type As DownloadContentType)
+            Downloads.Guarda(bytes, fileName, type)
+        End Sub
+
+        Public Sub SendFile(stream As Stream, fileName As String, type As DownloadContentType)
+            Downloads.Guarda(stream, fileName, type)
+        End Sub
+
+    End Class
+
+End Namespace
