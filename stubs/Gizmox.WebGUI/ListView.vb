@@ -115,6 +115,7 @@ Namespace Gizmox.WebGUI.Forms
         ''' <summary>The rows of the list.</summary>
         Public Shadows Class ListViewItemCollection
             Inherits SWF.ListView.ListViewItemCollection
+            Implements IEnumerable
 
             Private ReadOnly _owner As ListView
             Friend ReadOnly Rows As New List(Of ListViewItem)
@@ -175,7 +176,7 @@ Namespace Gizmox.WebGUI.Forms
                 _owner.Surface.RequestLayout()
             End Sub
 
-            Public Shadows Function GetEnumerator() As IEnumerator
+            Public Shadows Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
                 Return Rows.GetEnumerator()
             End Function
         End Class
