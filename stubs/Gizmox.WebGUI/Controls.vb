@@ -56,6 +56,11 @@ Namespace Gizmox.WebGUI.Forms
                 MyBase.BackgroundImageLayout = ToSwf(value)
             End Set
         End Property
+
+        ''' <summary>Clicks the button even when it is hidden, as the web one does (Windows Forms ignores hidden buttons).</summary>
+        Public Shadows Sub PerformClick()
+            OnClick(EventArgs.Empty)
+        End Sub
     End Class
 
     Public Class Label
