@@ -459,18 +459,18 @@ Public Class TabManuaisEscolares
     End Sub
 
     ''' <summary>
-    ''' Exports from every loaded manual, ignoring the on-screen filters. Opcao 1 keeps available
-    ''' manuals, 2 keeps unavailable ones, and any other value keeps all.
+    ''' Exports from every loaded manual, ignoring the on-screen filters. Opcao 1 keeps active
+    ''' manuals, 2 keeps inactive ones, and any other value keeps all.
     ''' </summary>
     Private Function CriarExcel(ByVal Opcao As Integer) As Byte()
 
         Dim listaManuais = LManuais
 
         If Opcao = 1 Then
-            listaManuais = LManuais.FindAll(Function(x) x.Disponivel = True)
+            listaManuais = LManuais.FindAll(Function(x) x.Ativo = True)
         End If
         If Opcao = 2 Then
-            listaManuais = LManuais.FindAll(Function(x) x.Disponivel = False)
+            listaManuais = LManuais.FindAll(Function(x) x.Ativo = False)
         End If
 
         Dim sClass As New ManageExcel.PretyXLS
@@ -503,7 +503,7 @@ Public Class TabManuaisEscolares
             ativo = "Não"
             If r.Recorrente Then esc = "Sim"
             If r.Profissional Then prof = "Sim"
-            If r.Disponivel Then ativo = "Sim"
+            If r.Ativo Then ativo = "Sim"
 
             Dim Stock As Integer = DcStockManuais.Try(r.ID_ManualEscolarAnoLetivo, 0)
             ' Sets DescAno on the shared manual objects in LManuais, not on copies.
