@@ -202,6 +202,7 @@ Public Class JConfEstadosManuais
 
         'Apaga Estado de manuais
         sManuais.ApagaEstado(EstadoManuaisApagar.IdEstado)
+        LVEstados.Items.Remove(item)
 
         'Elabora log do apagar estado
         Dim msgLog As String = "Estado com ID " & EstadoManuaisApagar.IdEstado & ", descricao " & EstadoManuaisApagar.Descricao & "," & If(EstadoManuaisApagar.Activo = True, "", " não") & " ativo."
