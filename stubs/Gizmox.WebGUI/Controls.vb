@@ -445,6 +445,21 @@ Namespace Gizmox.WebGUI.Forms
 
         ''' <summary>The web grid's page (the stand-in shows every row on one page).</summary>
         Public Property CurrentPage As Integer = 1
+
+        ''' <summary>The rows are this namespace's rows, in this namespace's collection.</summary>
+        Public Sub New()
+            RowTemplate = New DataGridViewRow()
+        End Sub
+
+        Public Shadows ReadOnly Property Rows As DataGridViewRowCollection
+            Get
+                Return CType(MyBase.Rows, DataGridViewRowCollection)
+            End Get
+        End Property
+
+        Protected Overrides Function CreateRowsInstance() As SWF.DataGridViewRowCollection
+            Return New DataGridViewRowCollection(Me)
+        End Function
     End Class
 
     Public Class DataGridViewRow
