@@ -119,12 +119,12 @@ Public Class Utils
 
     Public Shared Function PositiveIntegerComVazios1A5() As TextBoxValidation
         Dim errorMessage = "Este campo espera um número inteiro entre 1 e 5."
-        Return GenericValidator("[1-5]*", errorMessage, "1-5")
+        Return GenericValidator("[1-5]?", errorMessage, "1-5")
     End Function
 
     Public Shared Function PositiveIntegerComVazios1A20() As TextBoxValidation
         Dim errorMessage = "Este campo espera um número inteiro entre 1 e 20."
-        Return GenericValidator("[1-20]*", errorMessage, "1-20")
+        Return GenericValidator("([1-9]|1[0-9]|20)?", errorMessage, "0-9")
     End Function
 
     Public Shared Function NumeroBI() As TextBoxValidation
