@@ -1,0 +1,49 @@
+Imports ManuaisEscolares
+Imports Xunit
+
+Public Class MyMsgTests
+
+    <Fact>
+    Public Sub WMostraOAvisoNaSuaFormaEChamaOFecho()
+        FechaTudo()
+        Dim Fechou = False
+        MyMsg.W("Gravado", "Manuais", Sub(s, e) Fechou = True)
+        Assert.Equal("MANUAIS", Aberta(Of MyOwnMessageBox).LblMessageBoxTitle.Text)
+        Assert.False(Fechou)
+        Assert.Equal("Gravado", Mensagem())
+        Assert.True(Fechou)
+
+        MyMsg.W("Sem título")
+        Assert.Equal("AVISO", Aberta(Of MyOwnMessageBox).LblMessageBoxTitle.Text)
+        Assert.Equal("Sem título", Mensagem())
+        MyMsg.W(MyMsg.MyWarnings.NaoSelecionouATurma)
+        Assert.Equal("Não selecionou a turma.", Mensagem())
+        MyMsg.W(MyMsg.MyWarnings.ForamImportadosXRegistosComSucesso, "7")
+        Assert.Equal("Foram importados 7 registo(s) com sucesso.", Mensagem())
+        Assert.Null(Aberta(Of MyOwnMessageBox))
+    End Sub
+
+    <Fact>
+    Public Sub YNChamaARespostaEscolhidaComOSeuParametro()
+        FechaTudo()
+        Dim Respostas As New List(Of String)
+        MyMsg.YN("Apagar?", New Action(Of Object)(Sub(o) Respostas.Add("sim " & o)), 1, New Action(Of Object)(Sub(o) Respostas.Add("não " & o)), 2)
+        Assert.Equal("Apagar?", Aberta(Of MyYesOrNoMessageBox).LblMessageText.Text)
+        Assert.False(Aberta(Of MyYesOrNoMessageBox).btFechar.Visible)
+        Responde(False)
+        Assert.Equal({"não 2"}, Respostas)
+
+        MyMsg.YN("Gravar?", New Action(Sub() Respostas.Add("sim")), New Action(Sub() Respostas.Add("não")))
+        Responde(True)
+        Assert.Equal({"não 2", "sim"}, Respostas)
+
+        ' Com o botão de fechar pedido, fechar pelo X não responde.
+        MyMsg.YN("Fechar?", True, New Action(Sub() Respostas.Add("x")))
+        Dim Caixa = Aberta(Of MyYesOrNoMessageBox)
+        Assert.True(Caixa.btFechar.Visible)
+        Clica(Caixa.btFechar)
+        Assert.Equal(2, Respostas.Count)
+        Assert.Null(Aberta(Of MyYesOrNoMessageBox))
+    End Sub
+
+End Class
