@@ -82,8 +82,10 @@ Partial Public Class ManuaisGeral
     ''' </summary>
     Private Sub SaveRelacaoAnoManual(Manual As Manual)
         Dim ManualEscolarAnoLetivo As ManualEscolarAnoLetivo
-        ' Returns 0 when nothing matches, and the constructor below then starts a new record.
+        ' Returns 0 when nothing matches; the copy's own id is then used (its year was changed),
+        ' and for a copy with no id yet the constructor below starts a new record.
         Dim pk As Integer = GetIdManualRelacaoEscolaAnoLetivo(Manual.IDManual, Manual.ISBN, Manual.IDEscola, Manual.Fk_AnoEscolar, Manual.AnoLetivo, Manual.Profissional, Manual.Recorrente, True)
+        If pk = 0 Then pk = Manual.ID_ManualEscolarAnoLetivo
         ManualEscolarAnoLetivo = New ManualEscolarAnoLetivo(pk)
         ManualEscolarAnoLetivo.Fk_ManualEscolar = Manual.IDManual
         ManualEscolarAnoLetivo.AnoLectivo = Manual.AnoLetivo
