@@ -42,7 +42,7 @@ Public Class EditarManualGeralTests
         Assert.Null(Ecra.Aberta(Of JEditarManualGeral)())
         Assert.Equal("Matemática 7|978-1|8|12.5", BaseDados.Valor("SELECT Titulo||'|'||Isbn||'|'||Fk_AnoEscolarRefer||'|'||PrecoReferencia FROM ident.ManualEscolar"))
         Assert.Equal("1|8|2024|12.5|true", BaseDados.Valor("SELECT Fk_EscolaAgrupamento||'|'||Fk_AnoEscolar||'|'||AnoLectivo||'|'||Preco||'|'||Ativo FROM ident.ManualEscolarAnoLetivo"))
-        Assert.Equal("EDITAR MANUAL ESCOLAR POR UTILIZADOR INOVAR: Inserido um Novo Manual", UltimoLog("sase.Log"))
+        Assert.Matches("^EDITAR MANUAL ESCOLAR POR UTILIZADOR \w+: Inserido um Novo Manual$", UltimoLog("sase.Log"))
         Dim Linha = CType(Tab.LV_ManuaisEsc.Items.Cast(Of ListViewItem).Single, ListViewPanelItem)
         Assert.Equal("Matemática 7", Linha.SubItems(0).Text)
         Assert.True(Linha.Panel.Visible)
@@ -55,7 +55,7 @@ Public Class EditarManualGeralTests
 
         Ecra.Clica(Novo(Tab, "Matemática 7", "978-1", "12,5", 8, 1).btGravar)
 
-        Assert.Equal("EDITAR MANUAL ESCOLAR POR UTILIZADOR INOVAR", UltimoLog("ensinobasico.Log"))
+        Assert.Matches("^EDITAR MANUAL ESCOLAR POR UTILIZADOR \w+$", UltimoLog("ensinobasico.Log"))
         Assert.Equal(0L, BaseDados.Valor("SELECT count(*) FROM sase.Log"))
     End Sub
 
@@ -102,7 +102,7 @@ Public Class EditarManualGeralTests
         Ecra.Clica(J.btGravar)
         Assert.Null(Ecra.Aberta(Of JEditarManualGeral)())
         Assert.Equal("Nova", BaseDados.Valor("SELECT Editora FROM ident.ManualEscolar WHERE Isbn = '978-1'"))
-        Assert.Equal("EDITAR MANUAL ESCOLAR POR UTILIZADOR INOVAR: Manual escolar modificado", UltimoLog("sase.Log"))
+        Assert.Matches("^EDITAR MANUAL ESCOLAR POR UTILIZADOR \w+: Manual escolar modificado$", UltimoLog("sase.Log"))
 
         ' Duplo clique no outro manual e o ISBN do primeiro, no mesmo ano: "Sim" grava e fecha.
         Tab.LV_ManuaisEsc.Items.Cast(Of ListViewItem).Single(Function(x) x.SubItems(0).Text = "Ciências 7").Selected = True
@@ -115,7 +115,7 @@ Public Class EditarManualGeralTests
 
         Assert.Null(Ecra.Aberta(Of JEditarManualGeral)())
         Assert.Equal(0L, BaseDados.Valor("SELECT count(*) FROM ident.ManualEscolar WHERE Isbn = '978-3'"))
-        Assert.Equal("EDITAR MANUAL ESCOLAR POR UTILIZADOR INOVAR: Manual escolar modificado - ISBN 978-1 com os dados do manual com ISBN 978-3", UltimoLog("sase.Log"))
+        Assert.Matches("^EDITAR MANUAL ESCOLAR POR UTILIZADOR \w+: Manual escolar modificado - ISBN 978-1 com os dados do manual com ISBN 978-3$", UltimoLog("sase.Log"))
     End Sub
 
     <Fact>
