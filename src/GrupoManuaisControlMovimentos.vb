@@ -138,11 +138,13 @@ Public Class GrupoManuaisControlMovimentos
         Dim Saidas = Aggregate x In DicMovs Into Sum(Aggregate y In x.Value Into Sum(y.QtSaida))
         Dim Enstradas = Aggregate x In DicMovs Into Sum(Aggregate y In x.Value Into Sum(y.QtEntrada))
         SomaAteHoje = (Enstradas) - Saidas
-        Man.Stock = SomaAteHoje
+        ' The equivalent rows of Lista (Man among them) share this stock.
+        Dim Iguais = ManBL.ProcuraManuaisIguais(Man.ID_ManualEscolarAnoLetivo).Select(Function(x) x.ID_ManualEscolarAnoLetivo).ToList
+        Lista.FindAll(Function(x) Iguais.Contains(x.ID_ManualEscolarAnoLetivo)).ForEach(Sub(x) x.Stock = SomaAteHoje)
         ' temporário
         CarregaInfoLV()
-        ' The parent total includes the new stock only if Man is the same object held in Lista.
-        Dim Total As Double = Aggregate x In Lista Into Sum(CDbl(x.Stock))
+        ' The parent total counts equivalent rows once, as at load (InfoGrupo.GetTotalStock).
+        Dim Total As Double = CType(Item.Tag, Models.ManuaisAgrupados.InfoGrupo).GetTotalStock
         AtualizaColunaStockItem(Total)
     End Sub
 

@@ -234,7 +234,8 @@ Public Class MovimentosStockManuais
             Exit Sub
         End If
 
-        Dim L As List(Of Models.Manual) = M.ListaManuais
+        ' Equivalent rows share their movements, so each is taken once (ListaManuaisAgrupada).
+        Dim L As List(Of Models.Manual) = M.ListaManuais.Intersect(M.ListaManuaisAgrupada).ToList
         If L Is Nothing Then
             Exit Sub
         End If

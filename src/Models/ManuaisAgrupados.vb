@@ -96,7 +96,8 @@ Namespace Models
             End Function
 
             Public Function GetTotalStock() As Integer
-                Return ListaManuais.Sum(Function(x) x.Stock)
+                ' Equivalent rows share one stock, so each is counted once (ListaManuaisAgrupada).
+                Return ListaManuais.Intersect(ListaManuaisAgrupada).Sum(Function(x) x.Stock)
             End Function
 
             ''' <summary>
