@@ -232,7 +232,7 @@ Public Class JLstRegistoManEntradaSaida
 
             ' An invalid date stops the loop, so no later rows are processed.
             If Not IsDate(lst.SubItems(0).Text) Then
-                MyMsg.W("Data inválida")
+                Erros &= "Data inválida"
                 Exit For
             Else
                 r.Data = lst.SubItems(0).Text
