@@ -68,26 +68,20 @@ Public Class AnosEscolares
     End Function
 
     ''' <summary>
-    ''' Reverse lookup from label to key, built only from the False set of DaListaAnosEscolares.
-    ''' When two years share a label, only the first one is kept.
+    ''' Reverse lookup from the year number to key, over the years DaDicionarioAnosEscolares shows.
+    ''' The number is the label's leading digits ("7.º ano" gives "7"), as the import reads it.
+    ''' When two years share a number, only the first one is kept.
     ''' </summary>
     Public Function DaDicionarioAnosEscolaresIds() As Dictionary(Of String, Integer)
 
         Dim dic As New Dictionary(Of String, Integer)
 
-        Dim lista = Me.DaListaAnosEscolares(False)
+        For Each par As KeyValuePair(Of Integer, String) In Me.DaDicionarioAnosEscolares()
 
-        For Each _naemp As NomeAnoEscolar In lista
+            Dim designacao As String = System.Text.RegularExpressions.Regex.Match(par.Value, "^\d+").Value
 
-            Dim designacao As String = _naemp.NomeAbreviadoParaTurma
-            If _naemp.Fk_NivelEnsino <= 5 Then
-
-                designacao = _naemp.Designacao
-
-            End If
-
-            If Not dic.ContainsKey(designacao) Then
-                dic.Add(designacao, _naemp.Pk_NomeAnoEscolar)
+            If designacao <> "" AndAlso Not dic.ContainsKey(designacao) Then
+                dic.Add(designacao, par.Key)
             End If
 
 
