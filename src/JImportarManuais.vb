@@ -362,7 +362,12 @@ Public Class JImportarManuais
                 tEx.AcceptChanges()
             End If
 
-            tEx.Rows.Add(row.Cells.ToArray)
+            ' Each cell goes to its own column: a blank cell is not stored, and stays empty.
+            Dim valores(tEx.Columns.Count - 1) As Object
+            For Each c As NPOI.SS.UserModel.ICell In row.Cells
+                valores(c.ColumnIndex) = c
+            Next
+            tEx.Rows.Add(valores)
         Next
         tEx.AcceptChanges()
 
@@ -616,10 +621,9 @@ Public Class JImportarManuais
             End If
             Dim result As DataTable
             Try
-                ' For XLSX the first row becomes the column names and is not a data row. This
-                ' differs from the XLS path, where the header row arrives as data and is skipped
-                ' by its "Ano / Disciplina" text.
-                excelReader.IsFirstRowAsColumnNames = True
+                ' As in the XLS path, the header row arrives as data and is skipped by its
+                ' "Ano / Disciplina" text.
+                excelReader.IsFirstRowAsColumnNames = False
                 Dim dsR As DataSet = excelReader.AsDataSet()
                 excelReader.Close()
                 result = dsR.Tables(0)
