@@ -174,8 +174,8 @@ Public Class ConsultasTests
         Assert.Equal({"5.º ano", "10.º ano", "PR1"}, {Dic(6), Dic(14), Dic(18)})
         Assert.False(Dic.ContainsKey(17))
         Dim Ids = A.DaDicionarioAnosEscolaresIds()
-        Assert.Equal({17, 24}, {Ids("EFA"), Ids("CP1")})
-        Assert.False(Ids.ContainsKey("5.º ano"))
+        Assert.Equal({8, 14}, {Ids("7"), Ids("10")})
+        Assert.False(Ids.ContainsKey("EFA"))
     End Sub
 
     <Fact>
