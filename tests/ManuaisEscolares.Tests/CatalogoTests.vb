@@ -86,11 +86,6 @@ Public Class CatalogoTests
         Ecra.FechaTudo()
     End Sub
 
-    Private Shared Sub ClicaLinha(LV As ListView, Indice As Integer)
-        LV.SelectedItem = LV.Items(Indice)
-        Ecra.Clica(LV)
-    End Sub
-
     Private Shared Function Grupo(LV As ListView, Indice As Integer) As GrupoManuaisControl
         Return CType(CType(LV.Items(Indice), ListViewPanelItem).Panel, GrupoManuaisControl)
     End Function

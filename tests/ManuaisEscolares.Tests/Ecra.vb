@@ -72,6 +72,25 @@ Public Module Ecra
         Clica(If(Sim, YN.BtSim, YN.BtNao))
     End Sub
 
+    ''' <summary>Seleciona o separador Movimentos, como o utilizador.</summary>
+    Public Function AbreMovimentos(Janela As Form) As MovimentosStockManuais
+        Dim SubTab = Janela.Controls.OfType(Of SubTabManuais).Single
+        SubTab.MenuManuaisStock.SelectedIndex = 1
+        Processa()
+        Return SubTab.MovimentosStockManuais1
+    End Function
+
+    ''' <summary>Um clique numa linha da lista.</summary>
+    Public Sub ClicaLinha(LV As Gizmox.WebGUI.Forms.ListView, Indice As Integer)
+        LV.SelectedItem = LV.Items(Indice)
+        Clica(LV)
+    End Sub
+
+    ''' <summary>As colunas pedidas de cada linha, separadas por "|".</summary>
+    Public Function Linhas(LV As Gizmox.WebGUI.Forms.ListView, ParamArray Colunas() As Integer) As String()
+        Return LV.Items.Cast(Of Gizmox.WebGUI.Forms.ListViewItem).Select(Function(i) String.Join("|", Colunas.Select(Function(c) i.SubItems(c).Text))).ToArray
+    End Function
+
     Public Sub Processa()
         For i = 1 To 3
             Application.DoEvents()

@@ -78,24 +78,6 @@ Public Class MovimentosStockTests
         Ecra.FechaTudo()
     End Sub
 
-    ''' <summary>Seleciona o separador Movimentos, como o utilizador.</summary>
-    Private Shared Function AbreMovimentos(Janela As System.Windows.Forms.Form) As MovimentosStockManuais
-        Dim SubTab = Janela.Controls.OfType(Of SubTabManuais).Single
-        SubTab.MenuManuaisStock.SelectedIndex = 1
-        Ecra.Processa()
-        Return SubTab.MovimentosStockManuais1
-    End Function
-
-    Private Shared Sub ClicaLinha(LV As ListView, Indice As Integer)
-        LV.SelectedItem = LV.Items(Indice)
-        Ecra.Clica(LV)
-    End Sub
-
-    ''' <summary>As colunas pedidas de cada linha, separadas por "|".</summary>
-    Private Shared Function Linhas(LV As ListView, ParamArray Colunas() As Integer) As String()
-        Return LV.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", Colunas.Select(Function(c) i.SubItems(c).Text))).ToArray
-    End Function
-
     Private Shared Function Linha(G As GrupoManuaisControlMovimentos, IdExemplar As Integer) As Integer
         Return G.LV_ManuaisEsc.Items.Cast(Of ListViewItem).ToList.FindIndex(Function(i) CType(i.Tag, Models.Manual).ID_ManualEscolarAnoLetivo = IdExemplar)
     End Function

@@ -73,22 +73,6 @@ Public Class RegistosEntradaSaidaTests
         Ecra.FechaTudo()
     End Sub
 
-    Private Shared Function AbreMovimentos(Janela As System.Windows.Forms.Form) As MovimentosStockManuais
-        Dim SubTab = Janela.Controls.OfType(Of SubTabManuais).Single
-        SubTab.MenuManuaisStock.SelectedIndex = 1
-        Ecra.Processa()
-        Return SubTab.MovimentosStockManuais1
-    End Function
-
-    Private Shared Sub ClicaLinha(LV As ListView, Indice As Integer)
-        LV.SelectedItem = LV.Items(Indice)
-        Ecra.Clica(LV)
-    End Sub
-
-    Private Shared Function Linhas(LV As ListView, ParamArray Colunas() As Integer) As String()
-        Return LV.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", Colunas.Select(Function(c) i.SubItems(c).Text))).ToArray
-    End Function
-
     ''' <summary>Abre o separador Movimentos e o primeiro grupo.</summary>
     Private Shared Function AbreGrupo() As GrupoManuaisControlMovimentos
         Dim Mov = AbreMovimentos(Ecra.Abre())
