@@ -12,10 +12,7 @@ Namespace GalmelioDal.DALIDENT
         Private Sub New()
         End Sub
 
-        Public Shared Function [Select]() As SubSonic.Select
-            Return New SubSonic.Select()
-        End Function
-
+        ''' <summary>A SELECT of these columns; with none (also DB.Select without parentheses), every column.</summary>
         Public Shared Function [Select](ParamArray columns As String()) As SubSonic.Select
             Return New SubSonic.Select(columns)
         End Function
@@ -34,28 +31,20 @@ Namespace GalmelioDal.DALSASE
         Private Sub New()
         End Sub
 
-        Public Shared Function [Select]() As SubSonic.Select
-            Return New SubSonic.Select()
-        End Function
-
+        ''' <summary>A SELECT of these columns; with none (also DB.Select without parentheses), every column.</summary>
         Public Shared Function [Select](ParamArray columns As String()) As SubSonic.Select
             Return New SubSonic.Select(columns)
         End Function
 
     End Class
 
-    ''' <summary>The table names of the layer, as written in SQL.</summary>
+    ''' <summary>The table names the module writes into its own SQL.</summary>
     Public NotInheritable Class Tables
 
         Private Sub New()
         End Sub
 
         Public Const ManualEscolarAluno As String = "ManualEscolarAluno"
-        Public Const Candidatura As String = "Candidatura"
-        Public Const RegistoManualEntradaSaida As String = "RegistoManualEntradaSaida"
-        Public Const EstadoManual As String = "EstadoManual"
-        Public Const DistribuicaoManuaisPorEscalo As String = "DistribuicaoManuaisPorEscaloes"
-        Public Const Log As String = "Log"
 
     End Class
 
@@ -71,10 +60,7 @@ Namespace GalmelioDal.DALENSINOBASICO
         Private Sub New()
         End Sub
 
-        Public Shared Function [Select]() As SubSonic.Select
-            Return New SubSonic.Select()
-        End Function
-
+        ''' <summary>A SELECT of these columns; with none (also DB.Select without parentheses), every column.</summary>
         Public Shared Function [Select](ParamArray columns As String()) As SubSonic.Select
             Return New SubSonic.Select(columns)
         End Function
@@ -93,10 +79,7 @@ Namespace CydaNiaDAL.DAL
         Private Sub New()
         End Sub
 
-        Public Shared Function [Select]() As SubSonic.Select
-            Return New SubSonic.Select()
-        End Function
-
+        ''' <summary>A SELECT of these columns; with none (also DB.Select without parentheses), every column.</summary>
         Public Shared Function [Select](ParamArray columns As String()) As SubSonic.Select
             Return New SubSonic.Select(columns)
         End Function
