@@ -116,13 +116,8 @@ Namespace SubSonic
                     names.Add("CreatedOn") : ps.Add(NewParameter(ps.Count, DbType.DateTime, now))
                     names.Add("ModifiedOn") : ps.Add(NewParameter(ps.Count, DbType.DateTime, now))
                 End If
-                Dim sql As String
-                If names.Count = 0 Then
-                    sql = "INSERT INTO " & table.Name & " DEFAULT VALUES RETURNING " & pk.ColumnName
-                Else
-                    sql = "INSERT INTO " & table.Name & " (" & String.Join(", ", names) & ") VALUES (" &
-                          String.Join(", ", ps.Select(Function(p) "@" & p.ParameterName)) & ") RETURNING " & pk.ColumnName
-                End If
+                Dim sql As String = "INSERT INTO " & table.Name & " (" & String.Join(", ", names) & ") VALUES (" &
+                                    String.Join(", ", ps.Select(Function(p) "@" & p.ParameterName)) & ") RETURNING " & pk.ColumnName
                 Using cmd As NpgsqlCommand = DataService.Command(conn, tx, sql, ps)
                     _values(pk.ColumnName) = pk.ToDbValue(cmd.ExecuteScalar())
                 End Using
@@ -186,9 +181,6 @@ Namespace SubSonic
             Dim aNull As Boolean = a Is Nothing OrElse TypeOf a Is DBNull
             Dim bNull As Boolean = b Is Nothing OrElse TypeOf b Is DBNull
             If aNull OrElse bNull Then Return aNull AndAlso bNull
-            If TypeOf a Is Byte() AndAlso TypeOf b Is Byte() Then
-                Return DirectCast(a, Byte()).SequenceEqual(DirectCast(b, Byte()))
-            End If
             Return a.Equals(b)
         End Function
 

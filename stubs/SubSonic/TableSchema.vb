@@ -58,7 +58,7 @@ Namespace SubSonic
 
         ''' <summary>
         ''' A column and the database type its values are sent as. A Boolean value given to an
-        ''' integer-typed column (smallint flags such as Profissional) is sent as 1 or 0.
+        ''' integer-typed column (smallint flags such as Profissional) is sent as 1 or 0 (Convert's own rule).
         ''' </summary>
         Public NotInheritable Class TableColumn
 
@@ -88,10 +88,8 @@ Namespace SubSonic
                 Dim inv As CultureInfo = CultureInfo.InvariantCulture
                 Select Case DataType
                     Case DbType.Int16
-                        If TypeOf value Is Boolean Then Return If(CBool(value), 1S, 0S)
                         Return Convert.ToInt16(value, inv)
                     Case DbType.Int32
-                        If TypeOf value Is Boolean Then Return If(CBool(value), 1, 0)
                         Return Convert.ToInt32(value, inv)
                     Case DbType.Double
                         Return Convert.ToDouble(value, inv)
@@ -101,8 +99,6 @@ Namespace SubSonic
                         Return Convert.ToDateTime(value, inv)
                     Case DbType.String
                         Return Convert.ToString(value, inv)
-                    Case DbType.Binary
-                        Return DirectCast(value, Byte())
                     Case Else
                         Return value
                 End Select
