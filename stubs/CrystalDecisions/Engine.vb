@@ -41,14 +41,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         ''' <summary>
         ''' Writes the report as a new stream, positioned at its start, that stays usable after the
-        ''' report is disposed. Only PortableDocFormat is written.
+        ''' report is disposed. The format is PortableDocFormat, the only one there is.
         ''' </summary>
         Public Function ExportToStream(formatType As ExportFormatType) As Stream
-            If formatType <> ExportFormatType.PortableDocFormat Then
-                Throw New NotSupportedException("Only PortableDocFormat is written by this report engine.")
-            End If
             Dim pdf As New PdfTextDocument(Titulo())
-            For Each tabela As Table In _database.Tables
+            For Each tabela As Table In _database.Tables.Items
                 If tabela.DataSource IsNot Nothing Then
                     For Each linha As DataRow In tabela.DataSource.Rows
                         If linha.RowState <> DataRowState.Deleted Then pdf.AddBlock(TextoDaLinha(linha))
@@ -119,27 +116,17 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
     ''' <summary>The report's tables by position. Without the layout their number is not known, so a table exists once asked for.</summary>
     Public Class Tables
-        Implements IEnumerable(Of Table)
-
-        Private ReadOnly _items As New List(Of Table)
+        Friend ReadOnly Items As New List(Of Table)
 
         Default Public ReadOnly Property Item(index As Integer) As Table
             Get
                 If index < 0 Then Throw New ArgumentOutOfRangeException(NameOf(index))
-                While _items.Count <= index
-                    _items.Add(New Table())
+                While Items.Count <= index
+                    Items.Add(New Table())
                 End While
-                Return _items(index)
+                Return Items(index)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of Table) Implements IEnumerable(Of Table).GetEnumerator
-            Return _items.GetEnumerator()
-        End Function
-
-        Private Function GetEnumeratorObj() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class Table

@@ -3,9 +3,8 @@
 
 Namespace CrystalDecisions.Shared
 
-    ''' <summary>Formats ReportDocument.ExportToStream can be asked for. The stand-in writes PDF only.</summary>
+    ''' <summary>The format ReportDocument.ExportToStream is asked for: the module asks for PDF only.</summary>
     Public Enum ExportFormatType
-        NoFormat = 0
         PortableDocFormat = 5
     End Enum
 
