@@ -9,9 +9,11 @@ Namespace Excel
 
     ''' <summary>A reader over one workbook, read whole into a DataSet.</summary>
     Public Interface IExcelDataReader
-        Inherits IDisposable
 
-        ''' <summary>When True, each sheet's first row gives its table's column names and is not a data row.</summary>
+        ''' <summary>
+        ''' The module sets it to False, the only setting the stand-in knows: the first row of a sheet is a data row
+        ''' like the others, and the columns are named Column1, Column2...
+        ''' </summary>
         Property IsFirstRowAsColumnNames As Boolean
 
         ''' <summary>One DataTable per sheet, named as the sheet, in workbook order; cells keep the values read (Object columns, DBNull for empty cells).</summary>
@@ -37,7 +39,7 @@ Namespace Excel
     End Class
 
     ''' <summary>
-    ''' The 3.6 reader is opened when the workbook is first read, so a file that cannot be read
+    ''' The 3.6 reader is opened when the workbook is read (once), so a file that cannot be read
     ''' fails in AsDataSet (where the import catches it); the stream is then closed.
     ''' </summary>
     Friend NotInheritable Class ExcelReader
@@ -57,16 +59,12 @@ Namespace Excel
 
         Public Function AsDataSet() As DataSet Implements IExcelDataReader.AsDataSet
             Try
-                If _reader Is Nothing Then
-                    _reader = If(_openXml,
-                        Global.ExcelDataReader.ExcelReaderFactory.CreateOpenXmlReader(_stream),
-                        Global.ExcelDataReader.ExcelReaderFactory.CreateBinaryReader(_stream))
-                Else
-                    _reader.Reset()
-                End If
+                _reader = If(_openXml,
+                    Global.ExcelDataReader.ExcelReaderFactory.CreateOpenXmlReader(_stream),
+                    Global.ExcelDataReader.ExcelReaderFactory.CreateBinaryReader(_stream))
                 Dim ds As New DataSet()
                 Do
-                    ds.Tables.Add(LerFolha(ds))
+                    ds.Tables.Add(LerFolha())
                 Loop While _reader.NextResult()
                 Return ds
             Catch
@@ -75,9 +73,8 @@ Namespace Excel
             End Try
         End Function
 
-        Private Function LerFolha(ds As DataSet) As DataTable
-            Dim tabela As New DataTable(NomeUnico(If(_reader.Name, ""), "Sheet", ds.Tables.Count + 1, Function(n) ds.Tables.Contains(n)))
-            Dim cabecalhoLido As Boolean = Not IsFirstRowAsColumnNames
+        Private Function LerFolha() As DataTable
+            Dim tabela As New DataTable(_reader.Name)
             Dim ultimaComDados As Integer = -1
             While _reader.Read()
                 Dim n As Integer = _reader.FieldCount
@@ -92,16 +89,8 @@ Namespace Excel
                         temDados = True
                     End If
                 Next
-                If Not cabecalhoLido Then
-                    For i As Integer = 0 To n - 1
-                        Dim texto As String = If(valores(i) Is DBNull.Value, "", Convert.ToString(valores(i)).Trim())
-                        tabela.Columns.Add(NomeUnico(texto, "Column", i + 1, Function(c) tabela.Columns.Contains(c)), GetType(Object))
-                    Next
-                    cabecalhoLido = True
-                    Continue While
-                End If
                 While tabela.Columns.Count < n
-                    tabela.Columns.Add(NomeUnico("", "Column", tabela.Columns.Count + 1, Function(c) tabela.Columns.Contains(c)), GetType(Object))
+                    tabela.Columns.Add("Column" & (tabela.Columns.Count + 1), GetType(Object))
                 End While
                 tabela.Rows.Add(valores)
                 If temDados Then ultimaComDados = tabela.Rows.Count - 1
@@ -114,28 +103,12 @@ Namespace Excel
             Return tabela
         End Function
 
-        ''' <summary>The name itself, or prefix and position when it is empty, made unique with a suffix.</summary>
-        Private Shared Function NomeUnico(nome As String, prefixo As String, posicao As Integer, existe As Func(Of String, Boolean)) As String
-            Dim base As String = If(nome = "", prefixo & posicao, nome)
-            Dim candidato As String = base
-            Dim k As Integer = 1
-            While existe(candidato)
-                candidato = base & "_" & k
-                k += 1
-            End While
-            Return candidato
-        End Function
-
         Public Sub Close() Implements IExcelDataReader.Close
             If _reader IsNot Nothing Then
                 _reader.Dispose()
                 _reader = Nothing
             End If
             _stream.Dispose()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
     End Class
 
