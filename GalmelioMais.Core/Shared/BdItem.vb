@@ -11,11 +11,11 @@ Namespace GalmelioMais.Core.Shared
     End Enum
 
     ''' <summary>
-    ''' O tipo do ficheiro enviado ao utilizador.
+    ''' O tipo do ficheiro enviado ao utilizador (SendFile).
     ''' </summary>
     Public Enum DownloadContentType
-        <Description("application/pdf")> Pdf
-        <Description("application/vnd.ms-excel")> Excel
+        Pdf
+        Excel
     End Enum
 
 End Namespace

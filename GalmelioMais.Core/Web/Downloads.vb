@@ -3,7 +3,6 @@
 ' "PastaDownloads" do App.config.
 Imports System.Configuration
 Imports System.IO
-Imports GalmelioMais.Core.Shared
 
 Namespace GalmelioMais.Core.Web
 
@@ -12,7 +11,7 @@ Namespace GalmelioMais.Core.Web
         ''' <summary>
         ''' A pasta das transferências: appSettings "PastaDownloads" (relativa à pasta corrente), criada se faltar.
         ''' </summary>
-        Friend Function Pasta() As String
+        Private Function Pasta() As String
             Dim valor As String = ConfigurationManager.AppSettings("PastaDownloads")
             If String.IsNullOrWhiteSpace(valor) Then valor = "downloads"
             Dim caminho As String = Path.GetFullPath(Path.Combine(Environment.CurrentDirectory, valor))
@@ -21,38 +20,16 @@ Namespace GalmelioMais.Core.Web
         End Function
 
         ''' <summary>
-        ''' Guarda os bytes com o nome dado (só o nome, sem pastas), substituindo um ficheiro com o mesmo nome.
-        ''' Sem extensão no nome, junta a do tipo. Devolve o caminho do ficheiro guardado.
+        ''' Guarda os bytes com o nome dado (só o nome, sem pastas, e com a extensão que já traz), substituindo um
+        ''' ficheiro com o mesmo nome.
         ''' </summary>
-        Friend Function Guarda(bytes As Byte(), fileName As String, type As DownloadContentType) As String
-            Dim nome As String = Path.GetFileName(If(fileName, ""))
+        Friend Sub Guarda(bytes As Byte(), fileName As String)
+            Dim nome As String = Path.GetFileName(fileName)
             For Each c As Char In Path.GetInvalidFileNameChars()
                 nome = nome.Replace(c, "_"c)
             Next
-            If nome = "" Then nome = "download"
-            If Path.GetExtension(nome) = "" Then nome &= Extensao(type)
-            Dim destino As String = Path.Combine(Pasta(), nome)
-            File.WriteAllBytes(destino, If(bytes, New Byte() {}))
-            Return destino
-        End Function
-
-        Friend Function Guarda(stream As Stream, fileName As String, type As DownloadContentType) As String
-            Using copia As New MemoryStream()
-                If stream IsNot Nothing Then
-                    If stream.CanSeek Then stream.Position = 0
-                    stream.CopyTo(copia)
-                End If
-                Return Guarda(copia.ToArray(), fileName, type)
-            End Using
-        End Function
-
-        Private Function Extensao(type As DownloadContentType) As String
-            Select Case type
-                Case DownloadContentType.Pdf : Return ".pdf"
-                Case DownloadContentType.Excel : Return ".xls"
-                Case Else : Return ""
-            End Select
-        End Function
+            File.WriteAllBytes(Path.Combine(Pasta(), nome), bytes)
+        End Sub
 
     End Module
 

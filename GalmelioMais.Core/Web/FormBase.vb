@@ -16,13 +16,15 @@ Namespace GalmelioMais.Core.Web
         Private _aoTerminar As Action
         Private _cursorAntes As SWF.Cursor
 
-        ''' <summary>Entrega o ficheiro ao utilizador, como uma transferência do browser (ver Downloads).</summary>
-        Public Sub SendFile(bytes As Byte(), fileName As String, type As DownloadContentType)
-            Downloads.Guarda(bytes, fileName, type)
-        End Sub
-
+        ''' <summary>
+        ''' Entrega o ficheiro ao utilizador, como uma transferência do browser (ver Downloads). O nome traz a extensão;
+        ''' o tipo não é usado.
+        ''' </summary>
         Public Sub SendFile(stream As Stream, fileName As String, type As DownloadContentType)
-            Downloads.Guarda(stream, fileName, type)
+            Using copia As New MemoryStream()
+                stream.CopyTo(copia)
+                Downloads.Guarda(copia.ToArray(), fileName)
+            End Using
         End Sub
 
         ''' <summary>

@@ -1,6 +1,5 @@
 ' Parte do GalmelioMais.Core.Web: UserControlBase, a base dos painéis do programa, sobre o UserControl do
 ' Visual WebGUI: identificador e envio de ficheiros.
-Imports System.IO
 Imports System.Threading
 Imports GalmelioMais.Core.Shared
 
@@ -19,13 +18,12 @@ Namespace GalmelioMais.Core.Web
             End Get
         End Property
 
-        ''' <summary>Entrega o ficheiro ao utilizador, como uma transferência do browser (ver Downloads).</summary>
+        ''' <summary>
+        ''' Entrega o ficheiro ao utilizador, como uma transferência do browser (ver Downloads). O nome traz a extensão;
+        ''' o tipo não é usado.
+        ''' </summary>
         Public Sub SendFile(bytes As Byte(), fileName As String, type As DownloadContentType)
-            Downloads.Guarda(bytes, fileName, type)
-        End Sub
-
-        Public Sub SendFile(stream As Stream, fileName As String, type As DownloadContentType)
-            Downloads.Guarda(stream, fileName, type)
+            Downloads.Guarda(bytes, fileName)
         End Sub
 
     End Class
