@@ -23,7 +23,7 @@ Namespace Gizmox.WebGUI.Common
         End Sub
 
         ''' <summary>The program's base address: its folder as a file: URI, ending in "/".</summary>
-        Public Shared ReadOnly Property BaseAddress As Uri
+        Private Shared ReadOnly Property BaseAddress As Uri
             Get
                 Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
                 If Not dir.EndsWith(Path.DirectorySeparatorChar) Then dir &= Path.DirectorySeparatorChar
@@ -75,7 +75,7 @@ Namespace Gizmox.WebGUI.Common
         Public Shared Property FileChooser As Interfaces.IFileChooser = New DesktopFileChooser()
 
         ''' <summary>Hands a document address to the viewer; failures are ignored, as a browser would.</summary>
-        Public Shared Sub OpenDocument(url As String)
+        Friend Shared Sub OpenDocument(url As String)
             Dim location As String = Resources.ApplicationResource.MapUrl(url)
             If String.IsNullOrEmpty(location) Then Return
             Try
@@ -153,7 +153,10 @@ End Namespace
 
 Namespace Gizmox.WebGUI.Common.Resources
 
-    ''' <summary>Maps the web application's addresses to the files shipped with the program.</summary>
+    ''' <summary>
+    ''' Maps the web application's addresses to the files shipped with the program (for WebHost and HtmlBox). The
+    ''' module names only this namespace (an Imports of JImportarManuais), which needs a public type to exist.
+    ''' </summary>
     Public NotInheritable Class ApplicationResource
 
         Private Sub New()
@@ -163,7 +166,7 @@ Namespace Gizmox.WebGUI.Common.Resources
         ''' "/Manuais/x.pdf" (site-relative) and file: addresses become local paths under the program's folder
         ''' (query and fragment dropped); other absolute addresses are returned unchanged.
         ''' </summary>
-        Public Shared Function MapUrl(url As String) As String
+        Friend Shared Function MapUrl(url As String) As String
             If String.IsNullOrWhiteSpace(url) Then Return Nothing
             url = url.Trim()
             Dim absolute As Uri = Nothing

@@ -274,8 +274,6 @@ Namespace Gizmox.WebGUI.Forms
     Public Class CheckedListBox
         Inherits SWF.CheckedListBox
 
-        Private _selectionMode As SelectionMode
-
         Public Shadows Event ItemCheck(sender As Object, e As ItemCheckEventArgs)
 
         Public Sub New()
@@ -283,13 +281,6 @@ Namespace Gizmox.WebGUI.Forms
         End Sub
 
         Public Shadows Property SelectionMode As SelectionMode
-            Get
-                Return _selectionMode
-            End Get
-            Set(value As SelectionMode)
-                _selectionMode = value
-            End Set
-        End Property
 
         Protected Overrides Sub OnItemCheck(ice As SWF.ItemCheckEventArgs)
             MyBase.OnItemCheck(ice)
@@ -428,16 +419,7 @@ Namespace Gizmox.WebGUI.Forms
     Public Class TabPage
         Inherits SWF.TabPage
 
-        Private _offered As Boolean = True
-
-        Public Shadows Property Visible As Boolean
-            Get
-                Return _offered
-            End Get
-            Set(value As Boolean)
-                _offered = value
-            End Set
-        End Property
+        Public Shadows Property Visible As Boolean = True
     End Class
 
     Public Class DataGridView

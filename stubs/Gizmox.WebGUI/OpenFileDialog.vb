@@ -44,17 +44,11 @@ Namespace Gizmox.WebGUI.Forms
 
         ''' <summary>The uploaded file's details.</summary>
         Public Class UploadedFile
-            Private ReadOnly _originalFileName As String
-
             Friend Sub New(Optional originalFileName As String = "")
-                _originalFileName = originalFileName
+                Me.OriginalFileName = originalFileName
             End Sub
 
             Public ReadOnly Property OriginalFileName As String
-                Get
-                    Return _originalFileName
-                End Get
-            End Property
         End Class
     End Class
 
