@@ -1,3 +1,4 @@
+' Replacement for SubSonic 2 (query builder and ActiveRecord), over Npgsql.
 Imports System.Collections
 Imports System.Collections.Generic
 Imports System.Data
