@@ -114,19 +114,26 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Property
     End Class
 
-    ''' <summary>The report's tables by position. Without the layout their number is not known, so a table exists once asked for.</summary>
-    Public Class Tables
-        Friend ReadOnly Items As New List(Of Table)
+    ''' <summary>
+    ''' The report's tables or sections by position. Without the layout their number is not known, so one
+    ''' exists once asked for.
+    ''' </summary>
+    Public Class PorPosicao(Of T As New)
+        Friend ReadOnly Items As New List(Of T)
 
-        Default Public ReadOnly Property Item(index As Integer) As Table
+        Default Public ReadOnly Property Item(index As Integer) As T
             Get
                 If index < 0 Then Throw New ArgumentOutOfRangeException(NameOf(index))
                 While Items.Count <= index
-                    Items.Add(New Table())
+                    Items.Add(New T())
                 End While
                 Return Items(index)
             End Get
         End Property
+    End Class
+
+    Public Class Tables
+        Inherits PorPosicao(Of Table)
     End Class
 
     Public Class Table
@@ -184,24 +191,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Property
     End Class
 
-    ''' <summary>The report's sections by position. Without the layout a section exists once asked for.</summary>
     Public Class Sections
-        Private ReadOnly _items As New List(Of Section)
-
-        Default Public ReadOnly Property Item(index As Integer) As Section
-            Get
-                If index < 0 Then Throw New ArgumentOutOfRangeException(NameOf(index))
-                While _items.Count <= index
-                    _items.Add(New Section())
-                End While
-                Return _items(index)
-            End Get
-        End Property
+        Inherits PorPosicao(Of Section)
     End Class
 
     Public Class Section
-        Friend Sub New()
-        End Sub
     End Class
 
 End Namespace

@@ -19,15 +19,7 @@ Public Module BaseDados
     End Sub
 
     Public Sub Executa(Sql As String, ParamArray Valores() As Object)
-        Using Ligacao As New Npgsql.NpgsqlConnection(ConfigurationManager.ConnectionStrings("DALIDENT").ConnectionString)
-            Ligacao.Open()
-            Using Comando As New Npgsql.NpgsqlCommand(Sql, Ligacao)
-                For i = 0 To Valores.Length - 1
-                    Comando.Parameters.AddWithValue("p" & i, Valores(i))
-                Next
-                Comando.ExecuteNonQuery()
-            End Using
-        End Using
+        Valor(Sql, Valores)
     End Sub
 
     Public Function Valor(Sql As String, ParamArray Valores() As Object) As Object
