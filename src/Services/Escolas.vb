@@ -58,7 +58,7 @@ Public Class Escolas
 
         For Each resultado As DataRow In tabresultados.Rows
 
-            ret.Add(resultado.Try(EscolasAgrupamento.Columns.Fk_Escola, 0))
+            ret.Add(resultado.Try(EscolasAgrupamento.Columns.Pk_EscolaAgrupamento, 0))
 
         Next
 

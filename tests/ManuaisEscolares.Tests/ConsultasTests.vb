@@ -158,9 +158,9 @@ Public Class ConsultasTests
         Dim Niveis = E.DaListaNiveisEnsinoEscolasAgrupamento(New List(Of Integer) From {1, 3, 99})
         Assert.Equal({1, 3}, Niveis.Keys.OrderBy(Function(x) x))
         Assert.Equal({5, 8}, Niveis(3).OrderBy(Function(x) x))
-        Assert.Equal({101, 101}, E.DaListaIdsEscolaAgrupamento(101, True))
+        Assert.Equal({1, 2}, E.DaListaIdsEscolaAgrupamento(101, True).OrderBy(Function(x) x))
         Assert.Empty(E.DaListaIdsEscolaAgrupamento(104, True))
-        Assert.Equal({104}, E.DaListaIdsEscolaAgrupamento(104, False))
+        Assert.Equal({4}, E.DaListaIdsEscolaAgrupamento(104, False))
         Assert.Equal({1, 2, 3}, E.DaDicIdNomeEscolaAgrupamento(True).Keys.OrderBy(Function(x) x))
         Assert.Equal("Escola Básica do Outeiro (encerrada)", E.DaDicIdNomeEscolaAgrupamento(False)(4))
     End Sub
