@@ -606,10 +606,6 @@ Public Class TabManuaisEscolares
         Dim ManLetivo = LManuais.Find(Function(x) x.IDManual = MLinha.IDManual)
 
         If ManLetivo Is Nothing Then Return False
-        ' Academic year and school are taken from the first loaded manual with the same IDManual.
-        ' The row's manual object is changed in place.
-        MLinha.AnoLetivo = ManLetivo.AnoLetivo
-        MLinha.IDEscola = ManLetivo.IDEscola
 
 
         Dim JDadosEscola As New JEditarManualGeral

@@ -119,6 +119,20 @@ Public Class EditarManualGeralTests
     End Sub
 
     <Fact>
+    Public Sub OAAlteraOManualSemMexerNoOutroExemplarDaMesmaEscolaEAno()
+        BaseDados.Limpa()
+        BaseDados.NovoManual("Geografia Sete", "978-4", "Geografia", 1, 8, 9, 2023)
+        BaseDados.NovoManual("Geografia Sete", "978-4", "Geografia", 1, 8, 10)
+        BaseDados.Executa("UPDATE ident.ManualEscolarAnoLetivo SET Ativo = (AnoLectivo = 2024)")
+        Dim J = Altera(Ecra.Manuais(Ecra.Abre()), "Geografia Sete")
+        J.txtEditora.Text = "Nova"
+        Ecra.Clica(J.btGravar)
+
+        Assert.Equal("Nova", BaseDados.Valor("SELECT Editora FROM ident.ManualEscolar"))
+        Assert.Equal("2023|9|false 2024|10|true", BaseDados.Valor("SELECT string_agg(AnoLectivo||'|'||Preco||'|'||Ativo, ' ' ORDER BY AnoLectivo) FROM ident.ManualEscolarAnoLetivo"))
+    End Sub
+
+    <Fact>
     Public Sub OMaisDaEdicaoAssociaOManualAOutraEscola()
         BaseDados.Limpa()
         BaseDados.NovoManual("Português 8", "978-2", "Português", 1, 9, 10)
