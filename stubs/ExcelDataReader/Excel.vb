@@ -11,7 +11,7 @@ Namespace Excel
     Public Interface IExcelDataReader
 
         ''' <summary>
-        ''' The module sets it to False, the only setting the stand-in knows: the first row of a sheet is a data row
+        ''' True: the first row of each sheet names the columns and is not a data row. False: it is a data row
         ''' like the others, and the columns are named Column1, Column2...
         ''' </summary>
         Property IsFirstRowAsColumnNames As Boolean
@@ -76,6 +76,7 @@ Namespace Excel
         Private Function LerFolha() As DataTable
             Dim tabela As New DataTable(_reader.Name)
             Dim ultimaComDados As Integer = -1
+            Dim nomeadas As Boolean = False
             While _reader.Read()
                 Dim n As Integer = _reader.FieldCount
                 Dim valores(n - 1) As Object
@@ -92,6 +93,14 @@ Namespace Excel
                 While tabela.Columns.Count < n
                     tabela.Columns.Add("Column" & (tabela.Columns.Count + 1), GetType(Object))
                 End While
+                If IsFirstRowAsColumnNames AndAlso Not nomeadas Then
+                    nomeadas = True
+                    For i As Integer = 0 To n - 1
+                        Dim nome As String = Convert.ToString(valores(i))
+                        If nome <> "" AndAlso Not tabela.Columns.Contains(nome) Then tabela.Columns(i).ColumnName = nome
+                    Next
+                    Continue While
+                End If
                 tabela.Rows.Add(valores)
                 If temDados Then ultimaComDados = tabela.Rows.Count - 1
             End While
