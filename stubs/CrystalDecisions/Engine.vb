@@ -1,4 +1,4 @@
-' Stand-in for the Crystal Reports engine: writes the report's title and rows as a plain PDF.
+' Stand-in for the Crystal Reports engine: writes the report's title and rows as a PDF with PdfSharpCore.
 ' CrystalDecisions.CrystalReports.Engine: the report document and the parts of it the module sets.
 ' The report layout (.rpt) is not read: the title comes from the "Titulo" formula and the body lists
 ' the rows of the report's data source.
@@ -6,7 +6,10 @@
 Imports System.ComponentModel
 Imports System.Data
 Imports System.IO
+Imports System.Text
 Imports CrystalDecisions.Shared
+Imports PdfSharpCore.Drawing
+Imports PdfSharpCore.Pdf
 
 Namespace CrystalDecisions.CrystalReports.Engine
 
@@ -16,6 +19,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         ''' <summary>Title shown when the report's "Titulo" formula is not set.</summary>
         Private Const TituloPorOmissao As String = "Erros"
+        ''' <summary>A system font PdfSharpCore finds; Debian's fonts-dejavu-core brings it (.ci/run installs it).</summary>
+        Private Const Fonte As String = "DejaVu Sans"
+        Private Const LarguraPagina As Double = 595
+        Private Const AlturaPagina As Double = 842
+        Private Const Margem As Double = 56
 
         Private ReadOnly _database As New Database()
         Private ReadOnly _dataDefinition As New DataDefinition()
@@ -44,15 +52,93 @@ Namespace CrystalDecisions.CrystalReports.Engine
         ''' report is disposed. The format is PortableDocFormat, the only one there is.
         ''' </summary>
         Public Function ExportToStream(formatType As ExportFormatType) As Stream
-            Dim pdf As New PdfTextDocument(Titulo())
+            Dim linhas As New List(Of String)
             For Each tabela As Table In _database.Tables.Items
                 If tabela.DataSource IsNot Nothing Then
                     For Each linha As DataRow In tabela.DataSource.Rows
-                        If linha.RowState <> DataRowState.Deleted Then pdf.AddBlock(TextoDaLinha(linha))
+                        If linha.RowState = DataRowState.Deleted Then Continue For
+                        If linhas.Count > 0 Then linhas.Add("")
+                        linhas.AddRange(TextoDaLinha(linha).Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace(vbTab, "    ").TrimEnd(ControlChars.Lf).Split(ControlChars.Lf))
                     Next
                 End If
             Next
-            Return New MemoryStream(pdf.ToBytes(), False)
+            Return New MemoryStream(Pdf(Titulo(), linhas), False)
+        End Function
+
+        ''' <summary>
+        ''' A4 pages: the title in bold at the top of each, a rule, the lines below it (wrapped to the width),
+        ''' a new page when one is full and "Página i de n" at the foot. The text is WinAnsi in uncompressed
+        ''' content streams, so it stays readable in the file's bytes.
+        ''' </summary>
+        Private Shared Function Pdf(titulo As String, linhas As List(Of String)) As Byte()
+            Dim documento As New PdfDocument()
+            documento.Info.Title = titulo
+            documento.Options.CompressContentStreams = False
+            Dim opcoes As New XPdfFontOptions(PdfFontEncoding.WinAnsi)
+            Dim fonteTitulo As New XFont(Fonte, 14, XFontStyle.Bold, opcoes)
+            Dim fonteTexto As New XFont(Fonte, 10, XFontStyle.Regular, opcoes)
+            Dim g As XGraphics = Nothing
+            Dim y As Double
+            Dim novaPagina As Action =
+                Sub()
+                    If g IsNot Nothing Then g.Dispose()
+                    Dim pagina As PdfPage = documento.AddPage()
+                    pagina.Size = PdfSharpCore.PageSize.A4
+                    g = XGraphics.FromPdfPage(pagina)
+                    y = 60
+                    For Each t As String In Quebrar(g, titulo, fonteTitulo)
+                        g.DrawString(t, fonteTitulo, XBrushes.Black, Margem, y)
+                        y += 17
+                    Next
+                    g.DrawLine(New XPen(XColors.Black, 0.5), Margem, y - 9, LarguraPagina - Margem, y - 9)
+                    y += 9
+                End Sub
+            novaPagina()
+            For Each linha As String In linhas
+                For Each parte As String In Quebrar(g, linha, fonteTexto)
+                    If y > AlturaPagina - 60 Then novaPagina()
+                    If parte <> "" Then g.DrawString(parte, fonteTexto, XBrushes.Black, Margem, y)
+                    y += 13
+                Next
+            Next
+            g.Dispose()
+            Dim fonteRodape As New XFont(Fonte, 8, XFontStyle.Regular, opcoes)
+            For i As Integer = 0 To documento.PageCount - 1
+                Using gp As XGraphics = XGraphics.FromPdfPage(documento.Pages(i))
+                    Dim rodape As String = "Página " & (i + 1) & " de " & documento.PageCount
+                    gp.DrawString(rodape, fonteRodape, XBrushes.Black, LarguraPagina - Margem - gp.MeasureString(rodape, fonteRodape).Width, AlturaPagina - 34)
+                End Using
+            Next
+            Using s As New MemoryStream()
+                documento.Save(s, False)
+                Return s.ToArray()
+            End Using
+        End Function
+
+        ''' <summary>Wraps a line at spaces to the width between the margins; a word longer than that is cut.</summary>
+        Private Shared Function Quebrar(g As XGraphics, texto As String, fonte As XFont) As List(Of String)
+            Dim maximo As Double = LarguraPagina - 2 * Margem
+            Dim linhas As New List(Of String)
+            Dim atual As String = ""
+            For Each palavra As String In texto.Normalize(NormalizationForm.FormC).TrimEnd().Split(" "c)
+                Dim candidata As String = If(atual = "", palavra, atual & " " & palavra)
+                If g.MeasureString(candidata, fonte).Width <= maximo Then
+                    atual = candidata
+                    Continue For
+                End If
+                If atual <> "" Then linhas.Add(atual)
+                atual = palavra
+                While atual.Length > 1 AndAlso g.MeasureString(atual, fonte).Width > maximo
+                    Dim n As Integer = atual.Length - 1
+                    While n > 1 AndAlso g.MeasureString(atual.Substring(0, n), fonte).Width > maximo
+                        n -= 1
+                    End While
+                    linhas.Add(atual.Substring(0, n))
+                    atual = atual.Substring(n)
+                End While
+            Next
+            linhas.Add(atual)
+            Return linhas
         End Function
 
         ''' <summary>The "Titulo" formula's value: its text is a string literal, shown without the quotes.</summary>

@@ -1,4 +1,4 @@
-' Stand-in for the Crystal Reports engine: writes the report's title and rows as a plain PDF.
+' Stand-in for the Crystal Reports engine: writes the report's title and rows as a PDF with PdfSharpCore.
 ' CrystalDecisions.ReportSource: the cached-report contract the report's designer file implements.
 
 Imports CrystalDecisions.CrystalReports.Engine

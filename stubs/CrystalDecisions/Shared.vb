@@ -1,4 +1,4 @@
-' Stand-in for the Crystal Reports engine: writes the report's title and rows as a plain PDF.
+' Stand-in for the Crystal Reports engine: writes the report's title and rows as a PDF with PdfSharpCore.
 ' CrystalDecisions.Shared: the export format and the options type the report's designer file names.
 
 Namespace CrystalDecisions.Shared
