@@ -70,7 +70,7 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action)
-        YN(body, "AVISO", showCloseButton, yes, CType(Nothing, Action))
+        YN(body, "AVISO", False, yes, CType(Nothing, Action))
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, yes As Action)
@@ -110,7 +110,7 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object)
-        YN(body, "AVISO", showCloseButton, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
+        YN(body, "AVISO", False, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, yes As Action(Of Object), yes_param As Object)

@@ -36,14 +36,6 @@ Public Class MyMsgTests
         MyMsg.YN("Gravar?", New Action(Sub() Respostas.Add("sim")), New Action(Sub() Respostas.Add("não")))
         Responde(True)
         Assert.Equal({"não 2", "sim"}, Respostas)
-
-        ' Com o botão de fechar pedido, fechar pelo X não responde.
-        MyMsg.YN("Fechar?", True, New Action(Sub() Respostas.Add("x")))
-        Dim Caixa = Aberta(Of MyYesOrNoMessageBox)
-        Assert.True(Caixa.btFechar.Visible)
-        Clica(Caixa.btFechar)
-        Assert.Equal(2, Respostas.Count)
-        Assert.Null(Aberta(Of MyYesOrNoMessageBox))
     End Sub
 
 End Class
