@@ -24,43 +24,10 @@ Namespace GalmelioDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        ''' <summary>Loads the row with this key; with none, the record stays new.</summary>
-        Public Sub New(keyID As Object)
-            MyBase.New(keyID)
-        End Sub
-
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
 
-        Public Property Pk_Turma As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_Turma)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_Turma, value)
-            End Set
-        End Property
-
-        Public Property Fk_Escola As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Escola)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Escola, value)
-            End Set
-        End Property
-
-    End Class
-
-    ''' <summary>A list of Turma records.</summary>
-    Public Class TurmaCollection
-        Inherits ActiveList(Of Turma)
     End Class
 
     ''' <summary>
@@ -93,28 +60,9 @@ Namespace GalmelioDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        ''' <summary>Loads the row with this key; with none, the record stays new.</summary>
-        Public Sub New(keyID As Object)
-            MyBase.New(keyID)
-        End Sub
-
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_Log As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_Log)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_Log, value)
-            End Set
-        End Property
 
         Public Property Ip As String
             Get
@@ -161,11 +109,6 @@ Namespace GalmelioDal.DALENSINOBASICO
             End Set
         End Property
 
-    End Class
-
-    ''' <summary>A list of Log records.</summary>
-    Public Class LogCollection
-        Inherits ActiveList(Of Log)
     End Class
 
 End Namespace

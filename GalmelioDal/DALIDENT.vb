@@ -46,11 +46,6 @@ Namespace GalmelioDal.DALIDENT
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
@@ -147,11 +142,6 @@ Namespace GalmelioDal.DALIDENT
 
     End Class
 
-    ''' <summary>A list of ManualEscolar records.</summary>
-    Public Class ManualEscolarCollection
-        Inherits ActiveList(Of ManualEscolar)
-    End Class
-
     ''' <summary>
     ''' Table ManualEscolarAnoLetivo: A manual offered by one school in one school year (the copy whose stock and loans are kept).
     ''' </summary>
@@ -194,23 +184,9 @@ Namespace GalmelioDal.DALIDENT
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_ManualEscolarAnoLetivo As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_ManualEscolarAnoLetivo)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_ManualEscolarAnoLetivo, value)
-            End Set
-        End Property
 
         Public Property Fk_ManualEscolar As Integer
             Get
@@ -330,23 +306,9 @@ Namespace GalmelioDal.DALIDENT
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_IdentAluno As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_IdentAluno)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_IdentAluno, value)
-            End Set
-        End Property
 
         Public Property Nome As String
             Get
@@ -357,20 +319,6 @@ Namespace GalmelioDal.DALIDENT
             End Set
         End Property
 
-        Public Property NumeroProcesso As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.NumeroProcesso)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.NumeroProcesso, value)
-            End Set
-        End Property
-
-    End Class
-
-    ''' <summary>A list of IdentAluno records.</summary>
-    Public Class IdentAlunoCollection
-        Inherits ActiveList(Of IdentAluno)
     End Class
 
     ''' <summary>
@@ -396,16 +344,6 @@ Namespace GalmelioDal.DALIDENT
         End Class
 
         Public Sub New()
-        End Sub
-
-        ''' <summary>Loads the row with this key; with none, the record stays new.</summary>
-        Public Sub New(keyID As Object)
-            MyBase.New(keyID)
-        End Sub
-
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
         End Sub
 
         Protected Overrides Function GetSchema() As TableSchema.Table
@@ -480,62 +418,10 @@ Namespace GalmelioDal.DALIDENT
         Public Sub New()
         End Sub
 
-        ''' <summary>Loads the row with this key; with none, the record stays new.</summary>
-        Public Sub New(keyID As Object)
-            MyBase.New(keyID)
-        End Sub
-
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
 
-        Public Property Pk_EscolaAgrupamento As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_EscolaAgrupamento)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_EscolaAgrupamento, value)
-            End Set
-        End Property
-
-        Public Property Fk_Escola As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Escola)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Escola, value)
-            End Set
-        End Property
-
-        Public Property NomeEscola As String
-            Get
-                Return GetColumnValue(Of String)(Columns.NomeEscola)
-            End Get
-            Set(value As String)
-                SetColumnValue(Columns.NomeEscola, value)
-            End Set
-        End Property
-
-        ''' <summary>Kept as smallint: written as 1 (True) or 0 (False).</summary>
-        Public Property Activa As Boolean
-            Get
-                Return GetColumnValue(Of Boolean)(Columns.Activa)
-            End Get
-            Set(value As Boolean)
-                SetColumnValue(Columns.Activa, value)
-            End Set
-        End Property
-
-    End Class
-
-    ''' <summary>A list of EscolasAgrupamento records.</summary>
-    Public Class EscolasAgrupamentoCollection
-        Inherits ActiveList(Of EscolasAgrupamento)
     End Class
 
     ''' <summary>
@@ -561,28 +447,9 @@ Namespace GalmelioDal.DALIDENT
         Public Sub New()
         End Sub
 
-        ''' <summary>Loads the row with this key; with none, the record stays new.</summary>
-        Public Sub New(keyID As Object)
-            MyBase.New(keyID)
-        End Sub
-
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_EscolasAgrupamentoNivelEnsino As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_EscolasAgrupamentoNivelEnsino)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_EscolasAgrupamentoNivelEnsino, value)
-            End Set
-        End Property
 
         Public Property Fk_EscolaAgrupamento As Integer
             Get

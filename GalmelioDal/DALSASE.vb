@@ -48,11 +48,6 @@ Namespace GalmelioDal.DALSASE
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
@@ -138,15 +133,6 @@ Namespace GalmelioDal.DALSASE
             End Set
         End Property
 
-        Public Property Bolsa As Boolean
-            Get
-                Return GetColumnValue(Of Boolean)(Columns.Bolsa)
-            End Get
-            Set(value As Boolean)
-                SetColumnValue(Columns.Bolsa, value)
-            End Set
-        End Property
-
         Public Property NRegisto As Integer
             Get
                 Return GetColumnValue(Of Integer)(Columns.NRegisto)
@@ -156,11 +142,6 @@ Namespace GalmelioDal.DALSASE
             End Set
         End Property
 
-    End Class
-
-    ''' <summary>A list of ManualEscolarAluno records.</summary>
-    Public Class ManualEscolarAlunoCollection
-        Inherits ActiveList(Of ManualEscolarAluno)
     End Class
 
     ''' <summary>
@@ -214,23 +195,9 @@ Namespace GalmelioDal.DALSASE
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_Candidatura As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_Candidatura)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_Candidatura, value)
-            End Set
-        End Property
 
         Public Property Fk_Aluno As Integer
             Get
@@ -238,105 +205,6 @@ Namespace GalmelioDal.DALSASE
             End Get
             Set(value As Integer)
                 SetColumnValue(Columns.Fk_Aluno, value)
-            End Set
-        End Property
-
-        Public Property Fk_Turma As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Turma)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Turma, value)
-            End Set
-        End Property
-
-        Public Property Fk_Ano As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Ano)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Ano, value)
-            End Set
-        End Property
-
-        Public Property AnoLectivo As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.AnoLectivo)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.AnoLectivo, value)
-            End Set
-        End Property
-
-        Public Property Fk_Escalao As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Escalao)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Escalao, value)
-            End Set
-        End Property
-
-        Public Property NomeTurma As String
-            Get
-                Return GetColumnValue(Of String)(Columns.NomeTurma)
-            End Get
-            Set(value As String)
-                SetColumnValue(Columns.NomeTurma, value)
-            End Set
-        End Property
-
-        Public Property Repetente As Boolean
-            Get
-                Return GetColumnValue(Of Boolean)(Columns.Repetente)
-            End Get
-            Set(value As Boolean)
-                SetColumnValue(Columns.Repetente, value)
-            End Set
-        End Property
-
-        Public Property Fk_Matricula As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Matricula)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Matricula, value)
-            End Set
-        End Property
-
-        Public Property Fk_Escola As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Fk_Escola)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Fk_Escola, value)
-            End Set
-        End Property
-
-        Public Property MatriculaLandaRia As Boolean
-            Get
-                Return GetColumnValue(Of Boolean)(Columns.MatriculaLandaRia)
-            End Get
-            Set(value As Boolean)
-                SetColumnValue(Columns.MatriculaLandaRia, value)
-            End Set
-        End Property
-
-        Public Property MatriculaCydaNia As Boolean
-            Get
-                Return GetColumnValue(Of Boolean)(Columns.MatriculaCydaNia)
-            End Get
-            Set(value As Boolean)
-                SetColumnValue(Columns.MatriculaCydaNia, value)
-            End Set
-        End Property
-
-        Public Property SemLivros As Boolean
-            Get
-                Return GetColumnValue(Of Boolean)(Columns.SemLivros)
-            End Get
-            Set(value As Boolean)
-                SetColumnValue(Columns.SemLivros, value)
             End Set
         End Property
 
@@ -349,11 +217,6 @@ Namespace GalmelioDal.DALSASE
             End Set
         End Property
 
-    End Class
-
-    ''' <summary>A list of Candidatura records.</summary>
-    Public Class CandidaturaCollection
-        Inherits ActiveList(Of Candidatura)
     End Class
 
     ''' <summary>
@@ -383,28 +246,9 @@ Namespace GalmelioDal.DALSASE
         Public Sub New()
         End Sub
 
-        ''' <summary>Loads the row with this key; with none, the record stays new.</summary>
-        Public Sub New(keyID As Object)
-            MyBase.New(keyID)
-        End Sub
-
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_RegistoManualEntradaSaida As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_RegistoManualEntradaSaida)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_RegistoManualEntradaSaida, value)
-            End Set
-        End Property
 
         Public Property Fk_ManualEscolarAnoLetivo As Integer
             Get
@@ -442,11 +286,6 @@ Namespace GalmelioDal.DALSASE
             End Set
         End Property
 
-    End Class
-
-    ''' <summary>A list of RegistoManualEntradaSaida records.</summary>
-    Public Class RegistoManualEntradaSaidaCollection
-        Inherits ActiveList(Of RegistoManualEntradaSaida)
     End Class
 
     ''' <summary>
@@ -556,23 +395,9 @@ Namespace GalmelioDal.DALSASE
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_DistribuicaoManuaisPorEscaloes As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_DistribuicaoManuaisPorEscaloes)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_DistribuicaoManuaisPorEscaloes, value)
-            End Set
-        End Property
 
         Public Property AnoLectivo As Integer
             Get
@@ -676,23 +501,9 @@ Namespace GalmelioDal.DALSASE
             MyBase.New(keyID)
         End Sub
 
-        ''' <summary>Loads the first row whose column has this value; with none, the record stays new.</summary>
-        Public Sub New(columnName As String, columnValue As Object)
-            MyBase.New(columnName, columnValue)
-        End Sub
-
         Protected Overrides Function GetSchema() As TableSchema.Table
             Return Schema
         End Function
-
-        Public Property Pk_Log As Integer
-            Get
-                Return GetColumnValue(Of Integer)(Columns.Pk_Log)
-            End Get
-            Set(value As Integer)
-                SetColumnValue(Columns.Pk_Log, value)
-            End Set
-        End Property
 
         Public Property DescricaoLog As String
             Get
@@ -766,11 +577,6 @@ Namespace GalmelioDal.DALSASE
             End Set
         End Property
 
-    End Class
-
-    ''' <summary>A list of Log records.</summary>
-    Public Class LogCollection
-        Inherits ActiveList(Of Log)
     End Class
 
 End Namespace
