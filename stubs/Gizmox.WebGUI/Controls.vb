@@ -232,6 +232,24 @@ Namespace Gizmox.WebGUI.Forms
 
         Private _borderColor As BorderColor
 
+        ''' <summary>
+        ''' The web box writes each typed character over the mask position at the caret, so a full box (a date put
+        ''' in by the code) takes a new value typed over it; in insert mode Windows Forms refuses every key there.
+        ''' </summary>
+        Public Sub New()
+            InsertKeyMode = SWF.InsertKeyMode.Overwrite
+        End Sub
+
+        ''' <summary>
+        ''' A click into the box takes the keyboard, as in the browser. Mono gives no focus on a click to a box that
+        ''' its form already holds as ActiveControl without focus (a new row's box, after the focused button was
+        ''' disabled while another window had the keyboard), and the typed keys went nowhere.
+        ''' </summary>
+        Protected Overrides Sub OnMouseDown(e As SWF.MouseEventArgs)
+            If Not Focused Then Focus()
+            MyBase.OnMouseDown(e)
+        End Sub
+
         ''' <summary>A transparent border colour leaves the box without a border line.</summary>
         Public Property BorderColor As BorderColor
             Get

@@ -73,6 +73,40 @@ Public Class RegistosEntradaSaidaTests
         Ecra.FechaTudo()
     End Sub
 
+    <Fact>
+    Public Sub ADataEscritaNaLinhaNovaGravaSeTambemDepoisDaPrimeira()
+        BaseDados.Limpa()
+        BaseDados.NovoManual("Português 8", "978-8", "Português", 1, 8)
+        Dim F = AbreRegistos(AbreGrupo(), 1)
+        ' Cliques (botão esquerdo premido e largado à esquerda, a meia altura) e teclas pela fila de mensagens, como o rato e o teclado.
+        Dim Clique = Sub(c As System.Windows.Forms.Control)
+                         Envia(c, &H201, 1, c.Height \ 2 << 16 Or 2)
+                         Envia(c, &H202, 0, c.Height \ 2 << 16 Or 2)
+                     End Sub
+        For Each Linha In {({"20092024", "5"}), ({"25092024", "3"})}
+            Clique(F.btNovo)
+            Dim Nova = F.LV_Movimentos.Items.Cast(Of ListViewItem).Single(Function(i) i.Tag IsNot Nothing)
+            Dim Caixas = {0, 2}.Select(Function(i) CType(Nova.SubItems(i), ListViewItem.ListViewSubControlItem).Control).ToArray
+            For c = 0 To 1
+                Clique(Caixas(c))
+                Dim Foco = Caixas.FirstOrDefault(Function(x) x.Focused)
+                For Each Letra In If(Foco Is Nothing, "", Linha(c))
+                    Envia(Foco, &H102, AscW(Letra))
+                Next
+            Next
+            Clique(F.btGravar)
+            Clique(Ecra.Aberta(Of MyOwnMessageBox)().BtFechar)
+        Next
+        Assert.Equal("2024-09-20:50,2024-09-25:30", BaseDados.Valor("SELECT string_agg(to_char(DataMovimento, 'YYYY-MM-DD') || ':' || Quantidade, ',' ORDER BY DataMovimento) FROM sase.RegistoManualEntradaSaida"))
+        Ecra.FechaTudo()
+    End Sub
+
+    ''' <summary>Entrega uma mensagem do Windows (do rato ou do teclado) ao controlo.</summary>
+    Private Shared Sub Envia(Controlo As System.Windows.Forms.Control, Msg As Integer, WParam As Integer, Optional LParam As Integer = 0)
+        GetType(System.Windows.Forms.Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controlo, {System.Windows.Forms.Message.Create(Controlo.Handle, Msg, New IntPtr(WParam), New IntPtr(LParam))})
+        Ecra.Processa()
+    End Sub
+
     ''' <summary>Abre o separador Movimentos e o primeiro grupo.</summary>
     Private Shared Function AbreGrupo() As GrupoManuaisControlMovimentos
         Dim Mov = AbreMovimentos(Ecra.Abre())
