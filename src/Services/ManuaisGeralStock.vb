@@ -1,4 +1,5 @@
 Imports ManuaisEscolares.Models
+Imports GalmelioMais.Core.Extensions.Collections
 
 Namespace Services
 Partial Public Class ManuaisGeral
@@ -6,16 +7,81 @@ Partial Public Class ManuaisGeral
     ''' <summary>
     ''' O stock de cada exemplar (ID_ManualEscolarAnoLetivo): as entradas menos as saídas de
     ''' GetManuaisStock, o mesmo valor que GrupoManuaisControlMovimentos.MostraMovimentosManual mostra.
+    ''' Os exemplares, os empréstimos e os registos são lidos uma só vez; cada grupo de exemplares
+    ''' iguais (os critérios de ProcuraManuaisIguais) é somado uma vez.
     ''' </summary>
     Public Function GetQtStockManuais() As Dictionary(Of Integer, Integer)
         Dim rval As New Dictionary(Of Integer, Integer)
-        For Each Man As Manual In GetManuaisEscolares(New List(Of Integer))
-            Dim DicMovs As Dictionary(Of Date, List(Of InfoManuaisStock)) = GetManuaisStock(Man)
-            Dim Saidas = Aggregate x In DicMovs Into Sum(Aggregate y In x.Value Into Sum(y.QtSaida))
-            Dim Entradas = Aggregate x In DicMovs Into Sum(Aggregate y In x.Value Into Sum(y.QtEntrada))
-            rval(Man.ID_ManualEscolarAnoLetivo) = CInt(Entradas - Saidas)
+        Dim manuais As List(Of Manual) = GetManuaisEscolares(New List(Of Integer))
+
+        ' Os movimentos de cada exemplar, como GetManuaisStock os junta: os empréstimos e os
+        ' registos, estes arrumados como em DevListaMovimentosEntradasSaidasMan.
+        Dim dicmovs As New Dictionary(Of Integer, List(Of InfoManuaisStock))
+        For Each ManAluno As ManuaisAlunos In GetManuaisAlunos()
+            Dim idmanual As Integer = ManAluno.Manual.ID_ManualEscolarAnoLetivo
+            ' Sem o nome do aluno: só um nome igual à descrição de um registo mudaria a soma.
+            JuntaMovimento(dicmovs, idmanual, New InfoManuaisStock(idmanual, ManAluno.IdCandidatura, ManAluno.FK_Aluno, "", ManAluno.Data, 0, 0, 0, ManAluno.Devolucao))
+        Next
+        Dim DataDefault As New Date(1900, 1, 1)
+        For Each Reg As RegEntradaSaidaMan In ListarRegEntradasSaidasMan()
+            Dim info As New InfoManuaisStock
+            If Reg.TipoMov = "Entrada" Then
+                info.QtEntrada = Reg.Quant
+                info.Devolucao = Reg.Data
+                info.Data = DataDefault
+                info.NomeAlunoOuDescricao = "Entrada Manual"
+            End If
+            If Reg.TipoMov = "Saida" Or Reg.TipoMov = "Saída" Then
+                info.QtSaida = Reg.Quant
+                info.Data = Reg.Data
+                info.Devolucao = DataDefault
+                info.NomeAlunoOuDescricao = "Saída Manual"
+            End If
+            JuntaMovimento(dicmovs, Reg.FK_ManualEscolarAnoLetivo, info)
+        Next
+
+        ' Só os exemplares com o mesmo ISBN podem ser iguais; a soma de cada grupo fica guardada
+        ' pelo id do seu primeiro exemplar.
+        Dim porisbn = manuais.ToLookup(Function(x) x.ISBN)
+        Dim somas As New Dictionary(Of Integer, Integer)
+        For Each man As Manual In manuais
+            Dim iguais As List(Of Manual) = porisbn(man.ISBN).Where(Function(x) x.ISBN = man.ISBN And x.Fk_AnoEscolarRef = man.Fk_AnoEscolarRef And x.Fk_AnoEscolar = man.Fk_AnoEscolar And x.IDEscola = man.IDEscola And x.Profissional = man.Profissional And x.Recorrente = man.Recorrente And x.Preco = man.Preco).ToList
+            ' Um preço NaN não é igual a si mesmo: o exemplar fica sem iguais e soma 0, como antes.
+            Dim chave As Integer = If(iguais.Count > 0, iguais(0).ID_ManualEscolarAnoLetivo, man.ID_ManualEscolarAnoLetivo)
+            If Not somas.ContainsKey(chave) Then
+                somas(chave) = SomaStock(iguais.SelectMany(Function(x) Dictionaries.Try(dicmovs, x.ID_ManualEscolarAnoLetivo, New List(Of InfoManuaisStock))).ToList)
+            End If
+            rval(man.ID_ManualEscolarAnoLetivo) = somas(chave)
         Next
         Return rval
+    End Function
+
+    Private Sub JuntaMovimento(dicmovs As Dictionary(Of Integer, List(Of InfoManuaisStock)), idmanual As Integer, info As InfoManuaisStock)
+        If Not dicmovs.ContainsKey(idmanual) Then dicmovs.Add(idmanual, New List(Of InfoManuaisStock))
+        dicmovs(idmanual).Add(info)
+    End Sub
+
+    ''' <summary>
+    ''' As entradas menos as saídas que GetManuaisStock arruma por data: as mesmas datas abertas pela
+    ''' mesma ordem, um registo com a sua quantidade em cada data onde fica, um empréstimo com uma
+    ''' saída na data, uma entrada na devolução, ou as duas no mesmo dia.
+    ''' </summary>
+    Private Function SomaStock(movs As List(Of InfoManuaisStock)) As Integer
+        Dim DataDefault As New Date(1900, 1, 1)
+        Dim datas As New HashSet(Of Date)
+        Dim soma As Double = 0
+        For Each info As InfoManuaisStock In movs.OrderBy(Function(x) x.Data)
+            If Not info.Data = DataDefault Then datas.Add(info.Data)
+            If info.Devolucao > info.Data Then datas.Add(info.Devolucao)
+            Dim qt As Double = info.QtEntrada - info.QtSaida
+            If Not info.Devolucao = info.Data Then
+                If datas.Contains(info.Data) Then soma += If(IsRegManual(info), qt, -1)
+                If datas.Contains(info.Devolucao) Then soma += If(IsRegManual(info), qt, 1)
+            ElseIf datas.Contains(info.Data) And IsRegManual(info) Then
+                soma += qt
+            End If
+        Next
+        Return CInt(soma)
     End Function
 
 End Class

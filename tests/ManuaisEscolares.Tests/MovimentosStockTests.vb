@@ -78,6 +78,30 @@ Public Class MovimentosStockTests
         Ecra.FechaTudo()
     End Sub
 
+    <Fact>
+    Public Sub OStockDeCadaExemplarEASomaDosSeusMovimentos()
+        BaseDados.Limpa()
+        ' 1 e 2 são iguais (2024 e 2023); 3 é de outra escola, 4 tem outro preço, 5 é outro manual.
+        BaseDados.NovoManual("Matemática 7", "978-1", "Matemática", 1, 7)
+        BaseDados.NovoManual("Matemática 7", "978-1", "Matemática", 1, 7, AnoLetivo:=2023)
+        BaseDados.NovoManual("Matemática 7", "978-1", "Matemática", 2, 7)
+        BaseDados.NovoManual("Matemática 7", "978-1", "Matemática", 1, 7, Preco:=12, AnoLetivo:=2022)
+        BaseDados.NovoManual("Português 8", "978-2", "Português", 1, 8)
+        ' Empréstimos devolvidos depois, no mesmo dia, antes do empréstimo, e por devolver.
+        BaseDados.Executa("INSERT INTO sase.RegistoManualEntradaSaida (Fk_ManualEscolarAnoLetivo, DataMovimento, TipoMovimento, Quantidade) VALUES (1, '2024-09-01', 'Entrada', 10), (2, '2023-09-01', 'Entrada', 5), (2, '2024-01-15', 'Saída', 1), (1, '2024-11-15', 'Saida', 2), (3, '2024-09-02', 'Entrada', 4), (4, '2022-09-01', 'Entrada', 3), (4, '2023-06-30', 'Saida', 3);
+            INSERT INTO sase.ManualEscolarAluno (Fk_ManualEscolarAnoLetivo, Fk_Candidatura, Data, Devolucao, NRegisto) VALUES (1, 1, '2024-09-10', '2025-06-20', 1), (1, 2, '2024-09-12', NULL, 1), (2, 3, '2023-09-10', '2024-06-20', 1), (2, 4, '2023-09-11', '2023-09-11', 1), (2, 1, '2024-01-20', '2023-09-10', 1), (3, 2, '2024-09-15', NULL, 1), (5, 3, '2024-09-20', '2024-12-01', 1)")
+
+        Dim S As New Services.ManuaisGeral()
+        Dim Esperado As New Dictionary(Of Integer, Integer)
+        For Each Man In S.GetManuaisEscolares(New List(Of Integer))
+            Dim Movs = S.GetManuaisStock(Man).SelectMany(Function(x) x.Value)
+            Esperado(Man.ID_ManualEscolarAnoLetivo) = CInt(Movs.Sum(Function(x) x.QtEntrada) - Movs.Sum(Function(x) x.QtSaida))
+        Next
+        Dim Stock = S.GetQtStockManuais()
+        Assert.Equal(Esperado, Stock)
+        Assert.Equal({11, 11, 3, 0, 0}, Enumerable.Range(1, 5).Select(Function(i) Stock(i)))
+    End Sub
+
     Private Shared Function Linha(G As GrupoManuaisControlMovimentos, IdExemplar As Integer) As Integer
         Return G.LV_ManuaisEsc.Items.Cast(Of ListViewItem).ToList.FindIndex(Function(i) CType(i.Tag, Models.Manual).ID_ManualEscolarAnoLetivo = IdExemplar)
     End Function
