@@ -1,5 +1,4 @@
 Imports ManuaisEscolares.Models
-Imports GalmelioMais.Core.Extensions.Collections
 
 Namespace Services
 Partial Public Class ManuaisGeral
@@ -7,8 +6,7 @@ Partial Public Class ManuaisGeral
     ''' <summary>
     ''' O stock de cada exemplar (ID_ManualEscolarAnoLetivo): as entradas menos as saídas de
     ''' GetManuaisStock, o mesmo valor que GrupoManuaisControlMovimentos.MostraMovimentosManual mostra.
-    ''' Os exemplares, os empréstimos e os registos são lidos uma só vez; cada grupo de exemplares
-    ''' iguais (os critérios de ProcuraManuaisIguais) é somado uma vez.
+    ''' Os exemplares, os empréstimos e os registos são lidos uma só vez.
     ''' </summary>
     Public Function GetQtStockManuais() As Dictionary(Of Integer, Integer)
         Dim rval As New Dictionary(Of Integer, Integer)
@@ -16,11 +14,11 @@ Partial Public Class ManuaisGeral
 
         ' Os movimentos de cada exemplar, como GetManuaisStock os junta: os empréstimos e os
         ' registos, estes arrumados como em DevListaMovimentosEntradasSaidasMan.
-        Dim dicmovs As New Dictionary(Of Integer, List(Of InfoManuaisStock))
+        Dim movs As New List(Of KeyValuePair(Of Integer, InfoManuaisStock))
         For Each ManAluno As ManuaisAlunos In GetManuaisAlunos()
             Dim idmanual As Integer = ManAluno.Manual.ID_ManualEscolarAnoLetivo
             ' Sem o nome do aluno: só um nome igual à descrição de um registo mudaria a soma.
-            JuntaMovimento(dicmovs, idmanual, New InfoManuaisStock(idmanual, ManAluno.IdCandidatura, ManAluno.FK_Aluno, "", ManAluno.Data, 0, 0, 0, ManAluno.Devolucao))
+            movs.Add(New KeyValuePair(Of Integer, InfoManuaisStock)(idmanual, New InfoManuaisStock(idmanual, ManAluno.IdCandidatura, ManAluno.FK_Aluno, "", ManAluno.Data, 0, 0, 0, ManAluno.Devolucao)))
         Next
         Dim DataDefault As New Date(1900, 1, 1)
         For Each Reg As RegEntradaSaidaMan In ListarRegEntradasSaidasMan()
@@ -37,29 +35,17 @@ Partial Public Class ManuaisGeral
                 info.Devolucao = DataDefault
                 info.NomeAlunoOuDescricao = "Saída Manual"
             End If
-            JuntaMovimento(dicmovs, Reg.FK_ManualEscolarAnoLetivo, info)
+            movs.Add(New KeyValuePair(Of Integer, InfoManuaisStock)(Reg.FK_ManualEscolarAnoLetivo, info))
         Next
+        Dim movsporexemplar = movs.ToLookup(Function(x) x.Key, Function(x) x.Value)
 
-        ' Só os exemplares com o mesmo ISBN podem ser iguais; a soma de cada grupo fica guardada
-        ' pelo id do seu primeiro exemplar.
-        Dim porisbn = manuais.ToLookup(Function(x) x.ISBN)
-        Dim somas As New Dictionary(Of Integer, Integer)
+        ' Os exemplares iguais, com os critérios de ProcuraManuaisIguais, somam os mesmos movimentos.
         For Each man As Manual In manuais
-            Dim iguais As List(Of Manual) = porisbn(man.ISBN).Where(Function(x) x.ISBN = man.ISBN And x.Fk_AnoEscolarRef = man.Fk_AnoEscolarRef And x.Fk_AnoEscolar = man.Fk_AnoEscolar And x.IDEscola = man.IDEscola And x.Profissional = man.Profissional And x.Recorrente = man.Recorrente And x.Preco = man.Preco).ToList
-            ' Um preço NaN não é igual a si mesmo: o exemplar fica sem iguais e soma 0, como antes.
-            Dim chave As Integer = If(iguais.Count > 0, iguais(0).ID_ManualEscolarAnoLetivo, man.ID_ManualEscolarAnoLetivo)
-            If Not somas.ContainsKey(chave) Then
-                somas(chave) = SomaStock(iguais.SelectMany(Function(x) Dictionaries.Try(dicmovs, x.ID_ManualEscolarAnoLetivo, New List(Of InfoManuaisStock))).ToList)
-            End If
-            rval(man.ID_ManualEscolarAnoLetivo) = somas(chave)
+            Dim iguais As List(Of Manual) = manuais.FindAll(Function(x) x.ISBN = man.ISBN And x.Fk_AnoEscolarRef = man.Fk_AnoEscolarRef And x.Fk_AnoEscolar = man.Fk_AnoEscolar And x.IDEscola = man.IDEscola And x.Profissional = man.Profissional And x.Recorrente = man.Recorrente And x.Preco = man.Preco)
+            rval(man.ID_ManualEscolarAnoLetivo) = SomaStock(iguais.SelectMany(Function(x) movsporexemplar(x.ID_ManualEscolarAnoLetivo)).ToList)
         Next
         Return rval
     End Function
-
-    Private Sub JuntaMovimento(dicmovs As Dictionary(Of Integer, List(Of InfoManuaisStock)), idmanual As Integer, info As InfoManuaisStock)
-        If Not dicmovs.ContainsKey(idmanual) Then dicmovs.Add(idmanual, New List(Of InfoManuaisStock))
-        dicmovs(idmanual).Add(info)
-    End Sub
 
     ''' <summary>
     ''' As entradas menos as saídas que GetManuaisStock arruma por data: as mesmas datas abertas pela
