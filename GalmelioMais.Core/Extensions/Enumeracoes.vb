@@ -10,7 +10,6 @@ Namespace GalmelioMais.Core.Extensions
         ''' </summary>
         <Extension>
         Public Function GetDescription(valor As [Enum]) As String
-            If valor Is Nothing Then Return ""
             Dim nome As String = valor.ToString()
             Dim campo = valor.GetType().GetField(nome)
             If campo IsNot Nothing Then

@@ -56,7 +56,6 @@ Namespace CrystalDecisions.CrystalReports.Engine
             For Each tabela As Table In _database.Tables.Items
                 If tabela.DataSource IsNot Nothing Then
                     For Each linha As DataRow In tabela.DataSource.Rows
-                        If linha.RowState = DataRowState.Deleted Then Continue For
                         If linhas.Count > 0 Then linhas.Add("")
                         linhas.AddRange(TextoDaLinha(linha).Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace(vbTab, "    ").TrimEnd(ControlChars.Lf).Split(ControlChars.Lf))
                     Next
@@ -155,11 +154,10 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Function
 
         ''' <summary>
-        ''' A row's text: its non-empty values (empty text, DBNull and numeric zero count as empty).
-        ''' One value is shown as it is; several are shown one per line as "Column: value".
+        ''' A row's text: its non-empty values (empty text, DBNull and numeric zero count as empty), one per line.
         ''' </summary>
         Private Shared Function TextoDaLinha(linha As DataRow) As String
-            Dim valores As New List(Of KeyValuePair(Of String, String))
+            Dim valores As New List(Of String)
             For Each coluna As DataColumn In linha.Table.Columns
                 Dim v As Object = linha(coluna)
                 If v Is Nothing OrElse v Is DBNull.Value Then Continue For
@@ -170,14 +168,9 @@ Namespace CrystalDecisions.CrystalReports.Engine
                 End Select
                 Dim s As String = Convert.ToString(v)
                 If s.Trim() = "" Then Continue For
-                valores.Add(New KeyValuePair(Of String, String)(coluna.ColumnName, s))
+                valores.Add(s)
             Next
-            If valores.Count = 1 Then Return valores(0).Value
-            Dim partes As New List(Of String)
-            For Each kv In valores
-                partes.Add(kv.Key & ": " & kv.Value)
-            Next
-            Return String.Join(vbLf, partes)
+            Return String.Join(vbLf, valores)
         End Function
     End Class
 
@@ -209,7 +202,6 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         Default Public ReadOnly Property Item(index As Integer) As T
             Get
-                If index < 0 Then Throw New ArgumentOutOfRangeException(NameOf(index))
                 While Items.Count <= index
                     Items.Add(New T())
                 End While

@@ -50,7 +50,6 @@ Namespace Excel
         Private _reader As Global.ExcelDataReader.IExcelDataReader
 
         Friend Sub New(stream As Stream, openXml As Boolean)
-            If stream Is Nothing Then Throw New ArgumentNullException(NameOf(stream))
             _stream = stream
             _openXml = openXml
         End Sub

@@ -85,9 +85,8 @@ Namespace SubSonic
         Public Shared Function Delete(keyID As Object) As Integer
             Dim table As TableSchema.Table = (New T()).TableInfo
             Dim pk As TableSchema.TableColumn = table.PrimaryKey
-            Dim p As New NpgsqlParameter("p0", pk.DataType) With {.Value = pk.ToDbValue(keyID)}
             Using conn As NpgsqlConnection = DataService.Open(table.ConnectionStringName)
-                Using cmd As NpgsqlCommand = DataService.Command(conn, Nothing, "DELETE FROM " & table.Name & " WHERE " & pk.ColumnName & " = @p0", {p})
+                Using cmd As NpgsqlCommand = DataService.Command(conn, Nothing, "DELETE FROM " & table.Name & " WHERE " & pk.ColumnName & " = @p0", {NewParameter(0, pk.DataType, pk.ToDbValue(keyID))})
                     Return cmd.ExecuteNonQuery()
                 End Using
             End Using

@@ -74,9 +74,7 @@ Namespace SubSonic
         ''' <summary>Loads the rows into a new collection of records (TList is a …Collection class).</summary>
         Public Function ExecuteAsCollection(Of TList As New)() As TList
             Dim list As New TList
-            Dim loader As IRowLoader = TryCast(list, IRowLoader)
-            If loader Is Nothing Then Throw New InvalidOperationException(GetType(TList).Name & " is not a record collection.")
-            loader.LoadRows(ExecuteDataSet().Tables(0))
+            DirectCast(list, IRowLoader).LoadRows(ExecuteDataSet().Tables(0))
             Return list
         End Function
 

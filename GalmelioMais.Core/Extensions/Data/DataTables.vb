@@ -12,16 +12,12 @@ Namespace GalmelioMais.Core.Extensions.Data
         ''' False nos Boolean. As datas ficam DBNull, e DataRows.Try dá-lhes a data por omissão (1900-01-01).
         ''' </summary>
         Public Sub UnNullify(dt As DataTable)
-            If dt Is Nothing Then Exit Sub
             For Each col As DataColumn In dt.Columns
                 Dim neutro As Object = ValorNeutro(col.DataType)
-                If neutro Is Nothing OrElse col.Expression <> "" Then Continue For
-                Dim soLeitura As Boolean = col.ReadOnly
-                col.ReadOnly = False
+                If neutro Is Nothing Then Continue For
                 For Each r As DataRow In dt.Rows
-                    If r.RowState <> DataRowState.Deleted AndAlso r.IsNull(col) Then r(col) = neutro
+                    If r.IsNull(col) Then r(col) = neutro
                 Next
-                col.ReadOnly = soLeitura
             Next
         End Sub
 
@@ -62,11 +58,7 @@ Namespace GalmelioMais.Core.Extensions.Data
         End Function
 
         Private Function Distintos(Of T)(linhas As IEnumerable(Of DataRow), coluna As String) As IEnumerable(Of T)
-            Dim lista As New List(Of T)
-            For Each r As DataRow In linhas
-                If Not r.IsNull(coluna) Then lista.Add(ConverteChave(Of T)(r(coluna)))
-            Next
-            Return Enumerable.Distinct(lista).ToList()
+            Return linhas.Where(Function(r) Not r.IsNull(coluna)).Select(Function(r) ConverteChave(Of T)(r(coluna))).Distinct().ToList()
         End Function
 
         ''' <summary>

@@ -16,7 +16,7 @@ Namespace GalmelioMais.Core.Web.Style
         End Class
 
         Private Shared ReadOnly Marcados As New ConditionalWeakTable(Of SWF.Control, CorOriginal)
-        Friend Shared ReadOnly CorAlerta As Color = Color.Orange
+        Private Shared ReadOnly CorAlerta As Color = Color.Orange
 
         Private Sub New()
         End Sub
