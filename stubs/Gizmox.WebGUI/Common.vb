@@ -33,7 +33,7 @@ Namespace Gizmox.WebGUI.Common
 
         ''' <summary>
         ''' Gives the calling thread HttpContext.Current (one context and session for the whole program),
-        ''' as the web server did for every request. Called by every form, user control and list.
+        ''' as the web server did for every request. Called by every form and user control.
         ''' </summary>
         Public Shared Sub EnsureContext()
             If HttpContext.Current IsNot Nothing Then Return

@@ -65,15 +65,13 @@ Namespace Gizmox.WebGUI.Forms
 
     Public Class Label
         Inherits SWF.Label
-        Implements ITemplatedControl
 
-        Public Property CustomTemplate As String Implements ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
     End Class
 
     ''' <summary>A panel; its web border (style, colour, width) is drawn as plain lines.</summary>
     Public Class Panel
         Inherits SWF.Panel
-        Implements ITemplatedControl
 
         Private _borderStyle As BorderStyle = BorderStyle.None
         Private _borderColor As BorderColor
@@ -84,7 +82,7 @@ Namespace Gizmox.WebGUI.Forms
             SetStyle(SWF.ControlStyles.ResizeRedraw, True)
         End Sub
 
-        Public Property CustomTemplate As String Implements ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
 
         Public Property BorderColor As BorderColor
             Get
@@ -146,7 +144,6 @@ Namespace Gizmox.WebGUI.Forms
     ''' </summary>
     Public Class TextBox
         Inherits SWF.TextBox
-        Implements ITemplatedControl
 
         Private _borderStyle As BorderStyle = BorderStyle.FixedSingle
         Private _borderColor As BorderColor
@@ -156,7 +153,7 @@ Namespace Gizmox.WebGUI.Forms
         Public Event EnterKeyDown(sender As Object, e As KeyEventArgs)
 
         Public Property AllowDrag As Boolean
-        Public Property CustomTemplate As String Implements ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
 
         ''' <summary>A transparent border colour leaves the box without a border line (as the web page showed it).</summary>
         Public Property BorderColor As BorderColor
@@ -264,25 +261,22 @@ Namespace Gizmox.WebGUI.Forms
 
     Public Class ComboBox
         Inherits SWF.ComboBox
-        Implements ITemplatedControl
 
         Public Property BorderColor As BorderColor
-        Public Property CustomTemplate As String Implements ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
     End Class
 
     Public Class CheckBox
         Inherits SWF.CheckBox
-        Implements ITemplatedControl
 
         Public Property BorderColor As BorderColor
-        Public Property CustomTemplate As String Implements ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
     End Class
 
     Public Class RadioButton
         Inherits SWF.RadioButton
-        Implements ITemplatedControl
 
-        Public Property CustomTemplate As String Implements ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
     End Class
 
     ''' <summary>

@@ -11,7 +11,6 @@ Namespace Gizmox.WebGUI.Forms
     ''' </summary>
     Public Class Form
         Inherits SWF.Form
-        Implements Common.Interfaces.ITemplatedControl
 
         Public Sub New()
             WebHost.EnsureContext()
@@ -21,7 +20,7 @@ Namespace Gizmox.WebGUI.Forms
         Public Property BorderColor As BorderColor
         Public Property BorderStyle As BorderStyle
         Public Property BorderWidth As BorderWidth
-        Public Property CustomTemplate As String Implements Common.Interfaces.ITemplatedControl.CustomTemplate
+        Public Property CustomTemplate As String
 
         ''' <summary>The size of the window's content (a web pop-up has no frame around it).</summary>
         Public Shadows Property Size As Drawing.Size

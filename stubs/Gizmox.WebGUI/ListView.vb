@@ -5,7 +5,6 @@
 ' pushing the rows below down.
 Imports System.Collections.ObjectModel
 Imports System.Drawing
-Imports Gizmox.WebGUI.Common
 Imports SWF = System.Windows.Forms
 
 Namespace Gizmox.WebGUI.Forms
@@ -21,7 +20,6 @@ Namespace Gizmox.WebGUI.Forms
         Friend ReadOnly Surface As ListViewSurface
 
         Public Sub New()
-            WebHost.EnsureContext()
             _rows = New ListViewItemCollection(Me)
             Surface = New ListViewSurface(Me)
             Controls.Add(Surface)
@@ -97,11 +95,6 @@ Namespace Gizmox.WebGUI.Forms
             OnDoubleClick(EventArgs.Empty)
         End Sub
 
-        Protected Overrides Sub OnSizeChanged(e As EventArgs)
-            MyBase.OnSizeChanged(e)
-            Surface.Bounds = ClientRectangle
-        End Sub
-
         Protected Overrides Sub OnClientSizeChanged(e As EventArgs)
             MyBase.OnClientSizeChanged(e)
             Surface.Bounds = ClientRectangle
@@ -173,7 +166,6 @@ Namespace Gizmox.WebGUI.Forms
                     _owner.Surface.Detach(item, True)
                     item.Owner = Nothing
                 Next
-                _owner.Surface.RequestLayout()
             End Sub
 
             Public Shadows Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
