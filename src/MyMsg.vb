@@ -70,7 +70,7 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action)
-        YN(body, "AVISO", False, yes, CType(Nothing, Action))
+        YN(body, "AVISO", showCloseButton, yes, CType(Nothing, Action))
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, yes As Action)
@@ -110,7 +110,7 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object)
-        YN(body, "AVISO", False, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
+        YN(body, "AVISO", showCloseButton, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, yes As Action(Of Object), yes_param As Object)
@@ -125,44 +125,21 @@ Public Class MyMsg
         YN(body, "AVISO", False, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
     End Sub
 
-    ''' <summary>
-    ''' These hold the callback and argument of the latest call to the full overload below. The
-    ''' button handlers read them when clicked, not when YN is called, so a later call replaces what
-    ''' an open box will run.
-    ''' </summary>
-    Private Shared _yes As Action(Of Object)
-    Private Shared _no As Action(Of Object)
-    Private Shared _yes_param As Object
-    Private Shared _no_param As Object
-
     Friend Shared Sub YN(body As String, subject As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object, no As Action(Of Object), no_param As Object)
-        ' Stored before the box is shown so that InvokeYesMethod and InvokeNoMethod can reach them
-        ' from a handler that takes no arguments.
-        _yes = yes
-        _no = no
-        _yes_param = yes_param
-        _no_param = no_param
-
         Dim MsgBox As New MyYesOrNoMessageBox
 
         MsgBox.ConteudoMensagem = body
         MsgBox.TituloMensagem = subject
         MsgBox.MostraBotaoFechar = showCloseButton
-        ' Handlers are attached only for callbacks that are not Nothing, so _yes and _no are never
-        ' invoked as Nothing.
-        If yes IsNot Nothing Then AddHandler MsgBox.BotaoSimClicked, AddressOf InvokeYesMethod
-        If no IsNot Nothing Then AddHandler MsgBox.BotaoNaoClicked, AddressOf InvokeNoMethod
+        ' Each box's handlers hold its own callbacks and arguments, so a box opened while another
+        ' is open leaves the other's answers as they were. Handlers are attached only for
+        ' callbacks that are not Nothing.
+        If yes IsNot Nothing Then AddHandler MsgBox.BotaoSimClicked, Sub() yes.Invoke(yes_param)
+        If no IsNot Nothing Then AddHandler MsgBox.BotaoNaoClicked, Sub() no.Invoke(no_param)
 
         MsgBox.ShowDialog()
     End Sub
 
-    Private Shared Sub InvokeYesMethod()
-        _yes.Invoke(_yes_param)
-    End Sub
-
-    Private Shared Sub InvokeNoMethod()
-        _no.Invoke(_no_param)
-    End Sub
 #End Region
 
 #End Region

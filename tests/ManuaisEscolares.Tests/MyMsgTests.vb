@@ -38,4 +38,22 @@ Public Class MyMsgTests
         Assert.Equal({"não 2", "sim"}, Respostas)
     End Sub
 
+    <Fact>
+    Public Sub CadaPerguntaAbertaMostraOFechoPedidoEChamaAsSuasRespostas()
+        FechaTudo()
+        Dim Respostas As New List(Of String)
+        MyMsg.YN("Fechar?", True, New Action(Sub() Respostas.Add("sim")))
+        Assert.True(Aberta(Of MyYesOrNoMessageBox).btFechar.Visible)
+        Responde(True)
+
+        MyMsg.YN("Primeira?", New Action(Of Object)(Sub(o) Respostas.Add("sim " & o)), 1, New Action(Of Object)(Sub(o) Respostas.Add("não " & o)), 2)
+        Dim Primeira = Aberta(Of MyYesOrNoMessageBox)()
+        MyMsg.YN("Segunda?", True, New Action(Of Object)(Sub(o) Respostas.Add("sim " & o)), 3)
+        Assert.True(Aberta(Of MyYesOrNoMessageBox).btFechar.Visible)
+        Responde(True)
+        Clica(Primeira.BtNao)
+        Assert.Equal({"sim", "sim 3", "não 2"}, Respostas)
+    End Sub
+
+
 End Class
