@@ -133,6 +133,15 @@ Namespace GalmelioDal.DALSASE
             End Set
         End Property
 
+        Public Property Bolsa As Boolean
+            Get
+                Return GetColumnValue(Of Boolean)(Columns.Bolsa)
+            End Get
+            Set(value As Boolean)
+                SetColumnValue(Columns.Bolsa, value)
+            End Set
+        End Property
+
         Public Property NRegisto As Integer
             Get
                 Return GetColumnValue(Of Integer)(Columns.NRegisto)

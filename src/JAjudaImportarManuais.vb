@@ -1,7 +1,8 @@
 Public Class JAjudaImportarManuais
     Public Sub PopulateForm(ByVal Programa As Services.TipoPrograma)
 
-        Dim url As String = Web.HttpContext.Current.Request.UrlReferrer.GetLeftPart(UriPartial.Path)
+        ' Without a referrer the request's own address gives the folder.
+        Dim url As String = If(Web.HttpContext.Current.Request.UrlReferrer, Web.HttpContext.Current.Request.Url).GetLeftPart(UriPartial.Path)
 
         Dim existePath As Integer = url.LastIndexOf("/")
 
@@ -13,10 +14,10 @@ Public Class JAjudaImportarManuais
 
         Dim pdf As String = ""
         If Programa = Services.TipoPrograma.SASE Then
-            ' The millisecond value (0–999) changes the URL so a cached copy is not reused.
-            pdf = novoUrl + "/Manuais/ASE_manuais_escolares.pdf?v=" & DateTime.Now.Millisecond
+            ' The time in ticks changes the URL so a cached copy is not reused.
+            pdf = novoUrl + "/Manuais/ASE_manuais_escolares.pdf?v=" & DateTime.Now.Ticks
         Else
-            pdf = novoUrl + "/Manuais/Importar_Manuais_Escolares_Alunos.pdf?v=" & DateTime.Now.Millisecond
+            pdf = novoUrl + "/Manuais/Importar_Manuais_Escolares_Alunos.pdf?v=" & DateTime.Now.Ticks
         End If
 
         HtmlBox1.Url = pdf

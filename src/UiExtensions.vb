@@ -234,7 +234,14 @@ Public Module UiExtensions
 		' Convert.ToInt32 throws OverflowException for streams longer than Integer.MaxValue
 		' bytes.
 		Dim storedFileContents As Byte() = New [Byte](length - 1) {}
-		stream.Read(storedFileContents, 0, length)
+		stream.Position = 0
+		Dim lidos As Integer = 0
+		' A read may return fewer bytes than asked, so it repeats until the stream is read.
+		Do While lidos < length
+			Dim n As Integer = stream.Read(storedFileContents, lidos, length - lidos)
+			If n = 0 Then Exit Do
+			lidos += n
+		Loop
 		Return storedFileContents
 	End Function
 

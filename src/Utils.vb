@@ -157,8 +157,9 @@ Public Class Utils
     ''' <param name="LimiteSuperior">Hipotetico Limite Superior, podendo estar vazia para nao verificar</param>
     ''' <returns>True se estiver nos limites, False se nao estiver ou as datas parecem estar erradas</returns>
     Public Shared Function VerificaDataEntreLimites(ByVal Data As Date, ByVal LimiteInferior As Date, ByVal LimiteSuperior As Date, ByVal MostraMensagem As Boolean) As Boolean
-        ' Both limits are inclusive, so a date equal to either one is valid.
-        If Data < LimiteInferior OrElse Data > LimiteSuperior Then
+        ' Both limits are inclusive, so a date equal to either one is valid. An empty limit
+        ' (Nothing) is not checked: no date is before an empty lower limit.
+        If Data < LimiteInferior OrElse (LimiteSuperior <> Nothing AndAlso Data > LimiteSuperior) Then
             If MostraMensagem Then
                 MessageBox.Show("Data inválida.", "Validação de Campos", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If

@@ -1,7 +1,7 @@
 -- Linhas de referência no lugar da tabela de anos escolares do resto do programa escolar
 -- (ident.NomeAnoEscolar). Os ids são fixos porque Services/AnosEscolares.vb os filtra por valor:
 -- DaListaAnosEscolares guarda 17 e 24-38 (False) ou 18-23 e 42-45 (True); DaDicionarioAnosEscolares
--- guarda 1-16, 18-23, 42, 43, 45 e 47-62. Níveis de ensino até 5 mostram a Designacao, os outros o
+-- guarda 1-16, 18-23, 42-45 e 47-62. Níveis de ensino até 5 mostram a Designacao, os outros o
 -- NomeAbreviadoParaTurma. Pode correr-se várias vezes: linhas já existentes ficam como estão.
 SET client_min_messages = warning;
 

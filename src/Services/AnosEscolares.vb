@@ -39,7 +39,7 @@ Public Class AnosEscolares
                                                 8, 9, 10, 11, 12, 13, 14,
                                                 15, 16, 18, 19, 20, 21, 22,
                                                 23})
-        anosValidos.AddRange({42, 43, 45, 45, 47, 48, 49, 50, 51, 52, 53, 54, 55, 56, 57, 58, 59, 60, 61, 62})
+        anosValidos.AddRange({42, 43, 44, 45, 47, 48, 49, 50, 51, 52, 53, 54, 55, 56, 57, 58, 59, 60, 61, 62})
         ' Only keys in anosValidos reach the dictionary.
         lista.RemoveAll(Function(x) Not anosValidos.Contains(x.pk_NomeAnoEscolar))
 

@@ -1338,6 +1338,7 @@ Partial Public Class ManuaisGeral
             Aluno.Fk_Estado = ManualAluno.IdEstado
             Aluno.Valor = ManualAluno.Valor
             Aluno.Subsidio = ManualAluno.Subsidio
+            Aluno.Bolsa = ManualAluno.Bolsa
             Aluno.Devolucao = ManualAluno.Devolucao
             Aluno.Save(Utilizador)
             ' Writing the key back makes a second save of the same list update rather than insert.

@@ -171,7 +171,7 @@ Public Class ConsultasTests
         Assert.Equal({18, 19, 20, 21, 22, 23, 42, 43, 44, 45}, A.DaListaAnosEscolares(True).Select(Function(x) x.Pk_NomeAnoEscolar).OrderBy(Function(x) x))
         Assert.Equal({17}.Concat(Enumerable.Range(24, 15)), A.DaListaAnosEscolares(False).Select(Function(x) x.Pk_NomeAnoEscolar).OrderBy(Function(x) x))
         Dim Dic = A.DaDicionarioAnosEscolares()
-        Assert.Equal({"5.º ano", "10.º ano", "PR1"}, {Dic(6), Dic(14), Dic(18)})
+        Assert.Equal({"5.º ano", "10.º ano", "PR1", "PR9"}, {Dic(6), Dic(14), Dic(18), Dic(44)})
         Assert.False(Dic.ContainsKey(17))
         Dim Ids = A.DaDicionarioAnosEscolaresIds()
         Assert.Equal({8, 14}, {Ids("7"), Ids("10")})

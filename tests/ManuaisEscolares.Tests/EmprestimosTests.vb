@@ -43,11 +43,14 @@ Public Class EmprestimosTests
         Assert.Equal(0, S.DevMaxNRegistoManualAluno(1))
         S.SaveManuaisAlunos(L, "10.0.0.1 » ana")
         L(1).Turma = "5.º B"
+        L(1).Bolsa = True
         S.SaveManuaisAlunos(L, "10.0.0.1 » ana")
 
         Assert.Equal({1, 2}, L.Select(Function(x) x.NRegisto))
         Assert.Equal(2L, BaseDados.Valor("SELECT count(*) FROM sase.ManualEscolarAluno"))
         Assert.Equal("5.º B", BaseDados.Valor("SELECT Turma FROM sase.ManualEscolarAluno WHERE Pk_ManualEscolarAluno = @p0", L(1).IdManualAluno))
+        Assert.Equal({False, True}, L.Select(Function(x) CBool(BaseDados.Valor("SELECT Bolsa FROM sase.ManualEscolarAluno WHERE Pk_ManualEscolarAluno = @p0", x.IdManualAluno))))
+
         Assert.True(Emprestou(1))
         Assert.Equal(2, S.DevMaxNRegistoManualAluno(1))
         Assert.True(S.AlunoTemManual(1, Ids(0)))

@@ -55,5 +55,4 @@ Public Class MyMsgTests
         Assert.Equal({"sim", "sim 3", "não 2"}, Respostas)
     End Sub
 
-
 End Class

@@ -135,6 +135,9 @@ Public Class UiExtensionsTests
 
         Dim Fluxo As IO.Stream = New IO.MemoryStream(New Byte() {1, 2, 3})
         Assert.Equal(New Byte() {1, 2, 3}, Fluxo.AsByteArray())
+        Dim Escrito As IO.Stream = New IO.MemoryStream
+        Escrito.Write(New Byte() {4, 5}, 0, 2)
+        Assert.Equal(New Byte() {4, 5}, Escrito.AsByteArray())
     End Sub
 
 End Class

@@ -90,6 +90,7 @@ Public Class UtilsTests
         Assert.True(Utils.VerificaDataEntreLimites(#1/1/2024#, #1/1/2024#, #1/5/2024#, True))
         Assert.True(Utils.VerificaDataEntreLimites(#1/5/2024#, #1/1/2024#, #1/5/2024#, True))
         Assert.False(Utils.VerificaDataEntreLimites(#1/6/2024#, #1/1/2024#, #1/5/2024#, False))
+        Assert.True(Utils.VerificaDataEntreLimites(#1/6/2024#, Nothing, Nothing, False))
         Assert.Equal(0, SWF.Application.OpenForms.Count)
         Assert.False(Utils.VerificaDataEntreLimites(#12/31/2023#, #1/1/2024#, #1/5/2024#, True))
         Assert.Equal("Data inválida.", SWF.Application.OpenForms(0).Controls.OfType(Of SWF.Label).Single.Text)
