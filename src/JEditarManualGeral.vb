@@ -165,8 +165,9 @@ Public Class JEditarManualGeral
         dto.Editora = Me.txtEditora.Text
         dto.Autores = Me.txtAutores.Text
         dto.Codigo = Me.txtCodigo.Text
-        ' The CDbl call relies on the IsNumeric check above.
-        dto.PrecoReferencia = CDbl(Me.txtPreco.Text)
+        ' The CDbl call relies on the IsNumeric check above. In edit mode the price panel is hidden
+        ' and holds the copy's Preco, so the catalogue's reference price is kept.
+        If Novo Then dto.PrecoReferencia = CDbl(Me.txtPreco.Text)
         dto.Disciplina = Me.txtDisciplina.Text
         Dim IPUsername As String = Me.IP & " » " & Me.Username
 

@@ -133,6 +133,18 @@ Public Class EditarManualGeralTests
     End Sub
 
     <Fact>
+    Public Sub OAAlteraOManualSemTrocarOPrecoDeReferenciaPeloDoExemplar()
+        BaseDados.Limpa()
+        BaseDados.NovoManual("História 7", "978-5", "História", 1, 8, 12)
+        BaseDados.Executa("UPDATE ident.ManualEscolar SET PrecoReferencia = 10")
+        Dim J = Altera(Ecra.Manuais(Ecra.Abre()), "História 7")
+        J.txtISBN.Text = "978-6"
+        Ecra.Clica(J.btGravar)
+
+        Assert.Equal("978-6|10|12", BaseDados.Valor("SELECT Isbn||'|'||PrecoReferencia||'|'||Preco FROM ident.ManualEscolar JOIN ident.ManualEscolarAnoLetivo ON Fk_ManualEscolar = Pk_ManualEscolar"))
+    End Sub
+
+    <Fact>
     Public Sub OMaisDaEdicaoAssociaOManualAOutraEscola()
         BaseDados.Limpa()
         BaseDados.NovoManual("Português 8", "978-2", "Português", 1, 9, 10)
