@@ -207,10 +207,6 @@ Public Class JEditarManualGeral
                     Else
                         dto.ISBN = ISBNEscolhido
                         sManuais.SaveManual(dto, IPUsername)
-                        Me.Close()
-                        Me.Dispose()
-                        RaiseEvent GravouDados()
-                        DisposeHandlers()
                     End If
 
 
