@@ -206,6 +206,7 @@ Public Class JEditarManualGeral
                         Exit Sub
                     Else
                         dto.ISBN = ISBNEscolhido
+                        dto.AtualizaAnoTipoEnsinoPeloCodigoAno(NovoCodigoAno)
                         sManuais.SaveManual(dto, IPUsername)
                     End If
 
