@@ -190,7 +190,8 @@ Public Class WarningOnDirty
         If gEnabled = False Then Exit Sub
 
         ' alterar template
-        gCtrl.CustomTemplate = String.Join(" ", gCtrl.CustomTemplate, gWStyle)
+        ' Built from the original template, so repeated edits add the warning style only once.
+        gCtrl.CustomTemplate = String.Join(" ", gWOriginalStyle, gWStyle)
         Styler.ForceApply(gCtrl)
 
         ' acção adicional externa

@@ -32,9 +32,12 @@ Public Class WarningOnDirtyTests
         Aviso.SetWarningsToEnableTo(True)
         Assert.Equal({Cor.ToArgb, "Gravar"}, {Gravar.BackColor.ToArgb, Gravar.CustomTemplate})
 
-        GetType(SWF.Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Titulo, {New SWF.KeyPressEventArgs("x"c)})
+        ' Duas teclas: o aviso entra uma só vez no template.
+        For Each Letra In "xy"
+            GetType(SWF.Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Titulo, {New SWF.KeyPressEventArgs(Letra)})
+        Next
         Assert.NotEqual(Cor, Gravar.BackColor)
-        Assert.Contains("AlertGravar", Gravar.CustomTemplate)
+        Assert.Equal("Gravar AlertGravar", Gravar.CustomTemplate)
         Assert.True(Aviso.IsInEditMode AndAlso Estados.Last)
 
         Ecra.Clica(Gravar)
