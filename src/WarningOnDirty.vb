@@ -48,6 +48,8 @@ Public Class WarningOnDirty
     ''' <param name="ctrl"></param>
     ''' <remarks></remarks>
     Public Sub SetWarningControl(ByVal ctrl As Button)
+        ' Detaches the click from a button set before, so only one handler stays attached.
+        CleanWarningControl()
         gCtrl = ctrl
         ' Captures the template before any warning style is appended. Calling this after painting
         ' would store the painted template as the original.
@@ -71,8 +73,9 @@ Public Class WarningOnDirty
     ''' <param name="ctrl"></param>
     ''' <remarks></remarks>
     Public Sub SetControlsToHandlerWhenDirty(ByVal ParamArray ctrl() As Control)
-        ' Starts a fresh list, but handlers already attached to earlier controls are not removed
-        ' here.
+        ' Detaches the earlier controls before starting a fresh list, so none keeps a handler
+        ' that Disable and Dispose could no longer reach.
+        Disable()
         gWatchedCtrls = New List(Of Control)
         AddControlsToHandlerWhenDirty(ctrl)
     End Sub
