@@ -214,7 +214,8 @@ Public Class JLstRegistoManEntradaSaida
             Exit Sub
         End If
         AddRowLV()
-        ' Only one new row can exist until a successful save enables this button again.
+        ' Only one new row can exist until a successful save or a deletion enables this button
+        ' again.
         btNovo.Enabled = False
         btGravar.Enabled = True
     End Sub
@@ -313,6 +314,8 @@ Public Class JLstRegistoManEntradaSaida
             AlterouDados = True
             sManuais.RemoveRegEntradaSaidasMan(idToEl)
             PopulateForm(dto, NomeEscola)
+            ' The reload drops an unsaved new row, so a new one can be added again.
+            btNovo.Enabled = True
         Else
             MyMsg.W("Erro a processar Registo", "")
         End If
