@@ -347,15 +347,17 @@ Public Class JImportarManuais
             Return New DataTable
         End Try
 
-        ' Only the first sheet is read. The first row sets the column count, and it is kept as a
-        ' data row rather than used as column names.
+        ' Only the first sheet is read. A row wider than the ones before adds the missing columns,
+        ' and the first row is kept as a data row rather than used as column names.
         Dim sheet As NPOI.SS.UserModel.ISheet = hssfwb.GetSheet(hssfwb.GetSheetName(0))
         If sheet Is Nothing Then Return New DataTable
 
         For i = 0 To sheet.LastRowNum
             Dim row As NPOI.SS.UserModel.IRow = sheet.GetRow(i)
-            If i = 0 Then
-                For k As Integer = 0 To row.Cells.Count - 1
+            ' An empty row is not stored in the sheet; it is read as a row with no cells.
+            If row Is Nothing Then row = sheet.CreateRow(i)
+            If row.LastCellNum > tEx.Columns.Count Then
+                For k As Integer = tEx.Columns.Count To row.LastCellNum - 1
                     tEx.Columns.Add("Col " & k + 1, GetType(String))
                 Next
 
@@ -526,7 +528,8 @@ Public Class JImportarManuais
                 dicAnosIds.TryGetValue(Sing_ano, IdAnoEscolar)
 
                 Dim Manual_NOVO As Models.Manual
-                If LinhaValida Then
+                ' A Regular row whose year is not in dicAnosIds is listed as invalid.
+                If LinhaValida And (IdAnoEscolar > 0 Or Not RegularEscolher) Then
                     Manual_NOVO = New Models.Manual(0, Sing_titulo, Sing_editora, Sing_ISBN, Sing_aut, "", Preco, Sing_Disc, _
                                                 IdAnoEscolar, IDEscola, AnoLetivo, 0, True, 0, False, False, IdAnoEscolar, Preco, True)
                     Manual_NOVO.DescAno = Sing_ano
@@ -536,8 +539,6 @@ Public Class JImportarManuais
                     Manual_NOVO.TemCamposInvalidos = False
 
                     totalProcessadas += 1
-                    ' A Regular row whose year is not in dicAnosIds has IdAnoEscolar 0. It takes
-                    ' the Else branch, so it is also expanded into the three vocational years.
                     If RegularEscolher And IdAnoEscolar > 0 Then
                         listaManuais.Add(Manual_NOVO)
                     Else
@@ -545,8 +546,8 @@ Public Class JImportarManuais
                     End If
                 Else
                     Dim Manual_NOVO_ERRADO As Models.Manual
-                    ' An invalid row is stored with price 0 and year id 0. The "preço inválido"
-                    ' message is added for every invalid row, whatever made it invalid.
+                    ' An invalid row is stored with price 0 and year id 0. A row the parser rejects
+                    ' is named for its layout (Regular, or too few columns), otherwise for its price.
                     Manual_NOVO_ERRADO = New Models.Manual(0, Sing_titulo, Sing_editora, Sing_ISBN, Sing_aut, "", 0, Sing_Disc, _
                                         0, IDEscola, AnoLetivo, 0, True, 0, False, False, IdAnoEscolar, Preco, True)
                     Manual_NOVO_ERRADO.DescAno = Sing_ano
@@ -556,7 +557,7 @@ Public Class JImportarManuais
                     listaManuais.Add(Manual_NOVO_ERRADO)
 
                     If Not LinhaValida Then
-                        ErrosImportar &= "O Manual '" & Sing_titulo & "', tem preço " & StrPreco & " inválido" & vbNewLine
+                        ErrosImportar &= "O Manual '" & Sing_titulo & "', " & If(RegularEscolher Or campos.Length < 7, "a linha não tem o formato esperado", "tem preço " & StrPreco & " inválido") & vbNewLine
                     End If
 
                     If IdAnoEscolar = 0 Then
@@ -566,11 +567,14 @@ Public Class JImportarManuais
                 End If
 
             Catch ex As FileIO.MalformedLineException
-                ' A malformed CSV line is skipped, but it still counts in totalLidas.
+                ' A malformed CSV line is skipped and listed in the errors, but it still counts in
+                ' totalLidas.
+                ErrosImportar &= "A linha " & ex.LineNumber & " do ficheiro não é válida e não foi importada" & vbNewLine
                 Debugger.Break()
             End Try
             totalLidas += 1
         End While
+        Parser.Close()
 
         Me.lst = listaManuais
     End Sub
@@ -628,7 +632,8 @@ Public Class JImportarManuais
                 excelReader.Close()
                 result = dsR.Tables(0)
             Catch ex As Exception
-                ' Nothing makes ImportarDeExcel return without assigning lst.
+                ' Nothing makes ImportarDeExcel clear lst and report the file as unreadable.
+                excelReader.Close()
                 result = Nothing
             End Try
 
@@ -645,7 +650,11 @@ Public Class JImportarManuais
         Dim Extensao As String = arrF(arrF.Length - 1).ToUpper
 
         Dim dadosExcel As DataTable = LerExcel(caminho, Extensao)
-        If dadosExcel Is Nothing Then Return
+        If dadosExcel Is Nothing Then
+            ErrosImportar = "Não foi possível ler o ficheiro " & nome & "." & vbNewLine
+            Me.lst = New List(Of Models.Manual)
+            Return
+        End If
 
 
         Dim dicAnosIds As Dictionary(Of String, Integer) = sAnosEscolares.DaDicionarioAnosEscolaresIds
@@ -714,7 +723,8 @@ Public Class JImportarManuais
 
                 Dim IdAnoEscolar As Integer = 0
                 dicAnosIds.TryGetValue(Sing_ano, IdAnoEscolar)
-                If LinhaValida Then
+                ' A Regular row whose year is not in dicAnosIds is listed as invalid.
+                If LinhaValida And (IdAnoEscolar > 0 Or Not RegularEscolher) Then
 
                     Dim Manual_NOVO As Models.Manual
                     Manual_NOVO = New Models.Manual(0, Sing_titulo, Sing_editora, Sing_ISBN, Sing_aut, "", Preco, Sing_Disc, _
@@ -741,7 +751,7 @@ Public Class JImportarManuais
                     listaManuais.Add(Manual_NOVO_ERRADO)
 
                     If Not LinhaValida Then
-                        ErrosImportar &= "O Manual '" & Sing_titulo & "', tem preço " & StrPreco & " inválido" & vbNewLine
+                        ErrosImportar &= "O Manual '" & Sing_titulo & "', " & If(RegularEscolher Or arrTemp.Length < 7, "a linha não tem o formato esperado", "tem preço " & StrPreco & " inválido") & vbNewLine
                     End If
 
                     If IdAnoEscolar = 0 Then

@@ -251,12 +251,12 @@ Partial Public Class ManuaisGeral
             ' Only reference years 14, 15 and 16 can keep the Profissional and Recorrente flags;
             ' any other year has both cleared.
             If Not m.Fk_AnoEscolarRef = 14 And Not m.Fk_AnoEscolarRef = 15 And Not m.Fk_AnoEscolarRef = 16 Then
-                rec = False
-                prof = False
+                m.Profissional = False
+                m.Recorrente = False
+            Else
+                m.Profissional = prof
+                m.Recorrente = rec
             End If
-
-            m.Profissional = prof
-            m.Recorrente = rec
 
             IdManual = GetIDManual(m.ISBN, m.Fk_AnoEscolarRef)
             jaExiste = IdManual <> 0

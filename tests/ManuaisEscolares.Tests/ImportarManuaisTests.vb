@@ -49,6 +49,7 @@ Public Class ImportarManuaisTests
         Assert.Equal(Drawing.Color.Red, Errada.BackColor)
         Assert.False(CType(Errada.SubItems(0), LVItem.ListViewSubControlItem).Control.Enabled)
         Assert.Contains("O Manual 'Biologia 10-12', tem preço abc inválido", Aberta(Of JErrosProgressBar)().txtErros.Text)
+        Assert.Contains("A linha 4 do ficheiro não é válida e não foi importada", Aberta(Of JErrosProgressBar)().txtErros.Text)
 
         Clica(Imp.chkSeleccionar)
         Imp.chkLstEscolas.SetItemChecked(0, True)
@@ -58,16 +59,37 @@ Public Class ImportarManuaisTests
     End Sub
 
     <Fact>
+    Public Sub RegularComAnoDesconhecidoEGravadoComoProfissional()
+        BaseDados.Limpa()
+        Dim Imp = AbreImportar()
+        ' O 13.º ano não existe: a linha fica inválida, não passa a 10.º, 11.º e 12.º.
+        Carrega(Imp, Imp.btImportar, Ficheiro("lista.csv", Regular & vbLf & "10.º Ano - Física;Física 10;978-10;Rui Costa;Exemplo;15,00" & vbLf &
+                                                   "13.º Ano - Química;Química 13;978-13;Eva Lopes;Exemplo;9,00"))
+        Assert.Equal({"978-71|7", "978-72|7", "978-10|10", "978-13|13"}, Linhas(Imp))
+        Assert.Contains("O Manual 'Química 13', o ano escolar 13 não é válido", Aberta(Of JErrosProgressBar)().txtErros.Text)
+
+        ' Gravado como Profissional: o 10.º ano fica Profissional, mesmo depois de manuais do 7.º ano.
+        Clica(Imp.rdProfissional)
+        Clica(Imp.chkSeleccionar)
+        Imp.chkLstEscolas.SetItemChecked(0, True)
+        Clica(Imp.btGravar)
+        Responde(True)
+        Assert.Equal("14:1|8:0|8:0", String.Join("|", From x In {"978-10", "978-71", "978-72"} Select Valor("SELECT Fk_AnoEscolar || ':' || Profissional FROM ident.ManualEscolarAnoLetivo a JOIN ident.ManualEscolar m ON m.Pk_ManualEscolar = a.Fk_ManualEscolar WHERE m.Isbn = @p0", x)))
+    End Sub
+
+    <Fact>
     Public Sub ExcelComAsMesmasLinhasDaAMesmaLista()
         BaseDados.Limpa()
         Dim Imp = AbreImportar()
         Clica(Imp.rdProfissional)
-        ' Três linhas de títulos (saltadas no Profissional); a coluna 1 vazia não fica gravada na folha.
-        Dim Folha = ("T;i;t;u;l;o;s" & vbLf & "T;i;t;u;l;o;s" & vbLf & "Disciplina;Código;ISBN;Título;Editora;Autores;Preço" & vbLf & Profissional).Split(CChar(vbLf)).Take(6)
+        ' Três linhas de títulos (saltadas no Profissional), a 1.ª só com uma célula e a 2.ª vazia (não fica
+        ' gravada na folha); a coluna 1 vazia também não.
+        Dim Folha = ("Manuais" & vbLf & vbLf & "Disciplina;Código;ISBN;Título;Editora;Autores;Preço" & vbLf & Profissional).Split(CChar(vbLf)).Take(6)
         For Each Ext In {"xls", "xlsx"}
             Dim Livro As NPOI.SS.UserModel.IWorkbook = If(Ext = "xls", CType(New NPOI.HSSF.UserModel.HSSFWorkbook, NPOI.SS.UserModel.IWorkbook), New NPOI.XSSF.UserModel.XSSFWorkbook)
             Dim Sh = Livro.CreateSheet("Manuais")
             For r = 0 To Folha.Count - 1
+                If Folha(r) = "" Then Continue For
                 Dim Campos = Folha(r).Split(";"c)
                 Dim Linha = Sh.CreateRow(r)
                 For c = 0 To Campos.Length - 1
