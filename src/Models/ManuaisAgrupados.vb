@@ -198,18 +198,18 @@ Namespace Models
             Titulo = Titulo.ToUpper()
             Disciplina = Disciplina.ToUpper()
             Dim Lista As New List(Of InfoGrupo)
-            For Each Manual In ListaAgrupada
-                If (Manual.LinhaPrincipal.Titulo.ToUpper().Contains(Titulo) Or Titulo = "") And
-                   (Manual.LinhaPrincipal.Disciplina.ToUpper().Contains(Disciplina) Or Disciplina = "") Then
+            For Each Grupo In ListaAgrupada
+                If (Grupo.LinhaPrincipal.Titulo.ToUpper().Contains(Titulo) Or Titulo = "") And
+                   (Grupo.LinhaPrincipal.Disciplina.ToUpper().Contains(Disciplina) Or Disciplina = "") Then
                     If Ativos Then
-                        Manual.ListaManuais = Manual.GetDefaultList()
-                        If Not Manual.TodosInativos Then
-                            Lista.Add(Manual)
+                        Grupo.ListaManuais = Grupo.GetDefaultList()
+                        If Not Grupo.TodosInativos Then
+                            Lista.Add(Grupo)
                         End If
                     Else
-                        Manual.ListaManuais = Manual.Inativos()
-                        If Manual.TodosInativos() And Manual.ListaManuais.Count > 0 Then
-                            Lista.Add(Manual)
+                        Grupo.ListaManuais = Grupo.Inativos()
+                        If Grupo.TodosInativos() And Grupo.ListaManuais.Count > 0 Then
+                            Lista.Add(Grupo)
                         End If
                     End If
                 End If
@@ -226,24 +226,24 @@ Namespace Models
             Dim Lista As New List(Of InfoGrupo)
             Disc = Disc.ToUpper()
             Titulo = Titulo.ToUpper()
-            For Each Manual In ListaAgrupada
+            For Each Grupo In ListaAgrupada
                 ' A reference year of 0 falls back to the row's own school year before the year
                 ' test. The change stays on the main line.
-                If Manual.LinhaPrincipal.Fk_AnoEscolarRef = 0 Then
-                    Manual.LinhaPrincipal.Fk_AnoEscolarRef = Manual.LinhaPrincipal.Fk_AnoEscolar
+                If Grupo.LinhaPrincipal.Fk_AnoEscolarRef = 0 Then
+                    Grupo.LinhaPrincipal.Fk_AnoEscolarRef = Grupo.LinhaPrincipal.Fk_AnoEscolar
                 End If
-                If (Manual.LinhaPrincipal.Disciplina.ToUpper() = Disc Or Disc = "<DISCIPLINA>" Or Disc = "") And
-                    (Manual.LinhaPrincipal.Fk_AnoEscolarRef = Ano Or Ano = 0) And
-                        (Manual.LinhaPrincipal.Titulo.ToUpper().Contains(Titulo) Or Titulo = "") Then
+                If (Grupo.LinhaPrincipal.Disciplina.ToUpper() = Disc Or Disc = "<DISCIPLINA>" Or Disc = "") And
+                    (Grupo.LinhaPrincipal.Fk_AnoEscolarRef = Ano Or Ano = 0) And
+                        (Grupo.LinhaPrincipal.Titulo.ToUpper().Contains(Titulo) Or Titulo = "") Then
                     If Escola <> -1 Then
-                        Manual.ListaManuais = Manual.FiltrarEscolas(Escola)
-                        If Manual.ListaManuais.Count > 0 Then
-                            Lista.Add(Manual)
+                        Grupo.ListaManuais = Grupo.FiltrarEscolas(Escola)
+                        If Grupo.ListaManuais.Count > 0 Then
+                            Lista.Add(Grupo)
                         End If
                     Else
-                        Manual.ListaManuais = Manual.GetDefaultList()
-                        If Manual.ListaManuais.Count > 0 Then
-                            Lista.Add(Manual)
+                        Grupo.ListaManuais = Grupo.GetDefaultList()
+                        If Grupo.ListaManuais.Count > 0 Then
+                            Lista.Add(Grupo)
                         End If
                     End If
                 End If
@@ -258,10 +258,10 @@ Namespace Models
         ''' </summary>
         Public Function ExcluirIds(LidsManualAnoLetivo As List(Of Integer)) As List(Of InfoGrupo)
             Dim Lista As New List(Of InfoGrupo)
-            For Each Manual In ListaAgrupada
-                Manual.ListaManuais = Manual.ExcluirIds(LidsManualAnoLetivo)
-                If Manual.ListaManuais.Count > 0 Then
-                    Lista.Add(Manual)
+            For Each Grupo In ListaAgrupada
+                Grupo.ListaManuais = Grupo.ExcluirIds(LidsManualAnoLetivo)
+                If Grupo.ListaManuais.Count > 0 Then
+                    Lista.Add(Grupo)
                 End If
 
             Next
@@ -270,10 +270,10 @@ Namespace Models
 
         Public Function FiltarAnoEscolar(FkAno As Integer) As List(Of InfoGrupo)
             Dim Lista As New List(Of InfoGrupo)
-            For Each Manual In ListaAgrupada
-                Manual.ListaManuais = Manual.FiltrarAnoEscolar(FkAno)
-                If Manual.ListaManuais.Count > 0 Then
-                    Lista.Add(Manual)
+            For Each Grupo In ListaAgrupada
+                Grupo.ListaManuais = Grupo.FiltrarAnoEscolar(FkAno)
+                If Grupo.ListaManuais.Count > 0 Then
+                    Lista.Add(Grupo)
                 End If
             Next
             Return Lista
