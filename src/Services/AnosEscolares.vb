@@ -46,18 +46,18 @@ Public Class AnosEscolares
 
         Dim dic As New Dictionary(Of Integer, String)
 
-        For Each _naemp As NomeAnoEscolar In lista
+        For Each nomeAno As NomeAnoEscolar In lista
 
-            Dim designacao As String = _naemp.NomeAbreviadoParaTurma
+            Dim designacao As String = nomeAno.NomeAbreviadoParaTurma
             ' Teaching levels up to 5 are labelled with the full Designacao, and higher levels
             ' with the short class name.
-            If _naemp.Fk_NivelEnsino <= 5 Then
-                designacao = _naemp.Designacao
+            If nomeAno.Fk_NivelEnsino <= 5 Then
+                designacao = nomeAno.Designacao
 
             End If
             ' The first row for a key wins, and later rows with the same key are skipped.
-            If Not dic.ContainsKey(_naemp.pk_NomeAnoEscolar) Then
-                dic.Add(_naemp.pk_NomeAnoEscolar, designacao)
+            If Not dic.ContainsKey(nomeAno.pk_NomeAnoEscolar) Then
+                dic.Add(nomeAno.pk_NomeAnoEscolar, designacao)
             End If
 
         Next
