@@ -78,10 +78,10 @@ Public Class AnosEscolares
 
         For Each par As KeyValuePair(Of Integer, String) In Me.DaDicionarioAnosEscolares()
 
-            Dim designacao As String = System.Text.RegularExpressions.Regex.Match(par.Value, "^\d+").Value
+            Dim numero As String = System.Text.RegularExpressions.Regex.Match(par.Value, "^\d+").Value
 
-            If designacao <> "" AndAlso Not dic.ContainsKey(designacao) Then
-                dic.Add(designacao, par.Key)
+            If numero <> "" AndAlso Not dic.ContainsKey(numero) Then
+                dic.Add(numero, par.Key)
             End If
 
 
