@@ -534,8 +534,8 @@ Partial Public Class ManuaisGeral
     ''' DevListaMovimentosEntradasSaidasMan. Changing either text there changes how GetManuaisStock
     ''' counts quantities.
     ''' </summary>
-    Private Function IsRegManual(obj As InfoManuaisStock) As Boolean
-        Return obj.NomeAlunoOuDescricao = "Entrada Manual" Or obj.NomeAlunoOuDescricao = "Saída Manual"
+    Private Function IsRegManual(info As InfoManuaisStock) As Boolean
+        Return info.NomeAlunoOuDescricao = "Entrada Manual" Or info.NomeAlunoOuDescricao = "Saída Manual"
     End Function
 
     ''' <summary>
