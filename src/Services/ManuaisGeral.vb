@@ -356,8 +356,8 @@ Partial Public Class ManuaisGeral
 
             Dim manuais As List(Of Manual) = GetManuaisEscolares(ListaIdManuais)
             For Each r As DataRow In dt.Rows
-                Dim e As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
-                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = e)
+                Dim idmanualanoletivo As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
+                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = idmanualanoletivo)
                 If manuale Is Nothing Then
                     ' The placeholder has id 0, and the loan's FK_ManualEscolarAnoLetivo is taken
                     ' from it below, so such a loan carries 0 instead of its stored key.
@@ -1113,8 +1113,8 @@ Partial Public Class ManuaisGeral
 
             Dim manuais As List(Of Manual) = GetManuaisEscolares(ListaIdManuais)
             For Each r As DataRow In dt.Rows
-                Dim e As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
-                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = e)
+                Dim idmanualanoletivo As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
+                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = idmanualanoletivo)
                 If manuale Is Nothing Then
                     manuale = New Manual(0, "", "", "", "", "", 0, "", 0, 0, 0, 0, True, 0, False, False, 0, 0, True)
                 End If
@@ -1148,8 +1148,8 @@ Partial Public Class ManuaisGeral
 
             Dim manuais As List(Of Manual) = GetManuaisEscolares(ListaIdManuais)
             For Each r As DataRow In dt.Rows
-                Dim e As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
-                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = e)
+                Dim idmanualanoletivo As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
+                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = idmanualanoletivo)
                 If manuale Is Nothing Then
                     manuale = New Manual(0, "", "", "", "", "", 0, "", 0, 0, 0, 0, True, 0, False, False, 0, 0, True)
                 End If
@@ -1178,8 +1178,8 @@ Partial Public Class ManuaisGeral
 
             Dim manuais As List(Of Manual) = GetManuaisEscolares(ListaIdManuais)
             For Each r As DataRow In dt.Rows
-                Dim e As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
-                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = e)
+                Dim idmanualanoletivo As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
+                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = idmanualanoletivo)
                 If manuale Is Nothing Then
                     manuale = New Manual(0, "", "", "", "", "", 0, "", 0, 0, 0, 0, True, 0, False, False, 0, 0, True)
                 End If
@@ -1210,8 +1210,8 @@ Partial Public Class ManuaisGeral
             Dim ListaIdManuais As List(Of Integer) = DataTables.Distinct(dt.Select(), ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo).ToList
             Dim manuais As List(Of Manual) = GetManuaisEscolares(ListaIdManuais)
             For Each r As DataRow In dt.Rows
-                Dim e As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
-                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = e)
+                Dim idmanualanoletivo As Integer = DataRows.Try(r, ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo, 0)
+                Dim manuale As Manual = manuais.Find(Function(x) x.ID_ManualEscolarAnoLetivo = idmanualanoletivo)
                 ' Unlike the other loan readers, this one drops a loan whose manual record is
                 ' missing.
                 If manuale Is Nothing Then
