@@ -550,10 +550,10 @@ Partial Public Class ManuaisGeral
         ' Loans are gathered across all equivalent records, so records with the same ISBN,
         ' reference year, year, school, flags and price share one stock.
         Dim manuaisIguais As List(Of ManuaisAlunos) = DevListaManuaisAlunoIguais(Manual.ID_ManualEscolarAnoLetivo)
-        ' IdsAlunos holds ManualEscolarAnoLetivo ids, which is what GetAlunosComEstesManuais
+        ' IdsManuaisEmprestados holds ManualEscolarAnoLetivo ids, which is what GetAlunosComEstesManuais
         ' takes; the names come back keyed by student id.
-        Dim IdsAlunos = manuaisIguais.Select(Function(x) x.Manual.ID_ManualEscolarAnoLetivo).Distinct.ToList
-        Dim dicnomealuno As Dictionary(Of Integer, String) = GetAlunosComEstesManuais(IdsAlunos)
+        Dim IdsManuaisEmprestados = manuaisIguais.Select(Function(x) x.Manual.ID_ManualEscolarAnoLetivo).Distinct.ToList
+        Dim dicnomealuno As Dictionary(Of Integer, String) = GetAlunosComEstesManuais(IdsManuaisEmprestados)
 
         If manuaisIguais.Count > 0 Then
             Dim data, DataDevolucao As Date
