@@ -873,19 +873,19 @@ Partial Public Class ManuaisGeral
         If LidsManualEscolarAnoLetivo.Count = 0 Then Return dic
         strsql &= " Where " & ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo & " in " & Utils.BuildIN(LidsManualEscolarAnoLetivo, "")
         Dim dt As DataTable = SQL.Q(BdItem.IsCandidatura, strsql)
-        Dim lidscandidaturas As New List(Of Integer)
+        Dim lidsalunos As New List(Of Integer)
         Dim idaluno As Integer
         If dt.Rows.Count > 0 Then
             For Each r As DataRow In dt.Rows
                 idaluno = DataRows.Try(r, Candidatura.Columns.Fk_Aluno, 0)
 
-                ' lidscandidaturas holds student ids, which GetDicNomeAlunosPorCandidaturas looks
+                ' lidsalunos holds student ids, which GetDicNomeAlunosPorCandidaturas looks
                 ' up against IdentAluno.
-                If Not lidscandidaturas.Contains(idaluno) Then lidscandidaturas.Add(idaluno)
+                If Not lidsalunos.Contains(idaluno) Then lidsalunos.Add(idaluno)
             Next
         End If
 
-        Return GetDicNomeAlunosPorCandidaturas(lidscandidaturas)
+        Return GetDicNomeAlunosPorCandidaturas(lidsalunos)
 
     End Function
 
@@ -896,17 +896,17 @@ Partial Public Class ManuaisGeral
         If LidsManualEscolarAnoLetivo.Count = 0 Then Return dic
         strsql &= " Where " & ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo & " in " & Utils.BuildIN(LidsManualEscolarAnoLetivo, "")
         Dim dt As DataTable = SQL.Q(BdItem.IsCandidatura, strsql)
-        Dim lidscandidaturas As New List(Of Integer)
+        Dim lidsalunos As New List(Of Integer)
         Dim idaluno As Integer
         If dt.Rows.Count > 0 Then
             For Each r As DataRow In dt.Rows
                 idaluno = DataRows.Try(r, Candidatura.Columns.Fk_Aluno, 0)
 
-                If Not lidscandidaturas.Contains(idaluno) Then lidscandidaturas.Add(idaluno)
+                If Not lidsalunos.Contains(idaluno) Then lidsalunos.Add(idaluno)
             Next
         End If
 
-        Return GetDicDadosAlunosPorCandidaturas(lidscandidaturas)
+        Return GetDicDadosAlunosPorCandidaturas(lidsalunos)
 
     End Function
 
