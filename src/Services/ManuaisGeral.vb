@@ -436,13 +436,13 @@ Partial Public Class ManuaisGeral
     ''' order returned by ProcuraManuaisIguais.
     ''' </summary>
     Public Function DevListaManuaisAlunoIguais(PK_ManualEscolarAnoLetivo As Integer) As List(Of ManuaisAlunos)
-        Dim rval As List(Of ManuaisAlunos) = GetManuaisAlunos()
+        Dim lmanuaisalunos As List(Of ManuaisAlunos) = GetManuaisAlunos()
         Dim lalunos As New List(Of ManuaisAlunos)
         Dim lst As List(Of ManuaisAlunos)
         Dim rgmanuais As List(Of Manual) = ProcuraManuaisIguais(PK_ManualEscolarAnoLetivo)
         For n As Integer = 0 To rgmanuais.Count - 1
             Dim man As Manual = rgmanuais(n)
-            lst = rval.FindAll(Function(x) x.Manual.ID_ManualEscolarAnoLetivo = man.ID_ManualEscolarAnoLetivo)
+            lst = lmanuaisalunos.FindAll(Function(x) x.Manual.ID_ManualEscolarAnoLetivo = man.ID_ManualEscolarAnoLetivo)
             lalunos.AddRange(lst)
         Next
 
