@@ -494,7 +494,7 @@ Partial Public Class ManuaisGeral
         Dim dt As DataTable = SQL.Q(BdItem.IsCandidatura, strsql)
         Dim data As Date
         Dim idmanualanoletivo As Integer
-        Dim DataDevolucao As Date = New Date(1900, 1, 1)
+        Dim DataDefault As Date = New Date(1900, 1, 1)
 
         Dim tipomov As String
         Dim Qt As Integer
@@ -512,13 +512,13 @@ Partial Public Class ManuaisGeral
             If tipomov = "Entrada" Then
                 info.QtEntrada = Qt
                 info.Devolucao = data
-                info.Data = DataDevolucao
+                info.Data = DataDefault
                 info.NomeAlunoOuDescricao = "Entrada Manual"
             End If
             If tipomov = "Saida" Or tipomov = "Saída" Then
                 info.QtSaida = Qt
                 info.Data = data
-                info.Devolucao = DataDevolucao
+                info.Devolucao = DataDefault
                 info.NomeAlunoOuDescricao = "Saída Manual"
             End If
             ' A type matching neither test is still added, with both quantities 0.
