@@ -311,8 +311,8 @@ Partial Public Class ManuaisGeral
     ''' </summary>
     Public Function GetManuaisEscolares(lids As List(Of Integer)) As List(Of Manual)
         Dim rval As New List(Of Manual)
-        Dim y As New AnosEscolares
-        Dim dicanos As Dictionary(Of Integer, String) = y.DaDicionarioAnosEscolares()
+        Dim anos As New AnosEscolares
+        Dim dicanos As Dictionary(Of Integer, String) = anos.DaDicionarioAnosEscolares()
         Dim strquery As String = DALIDENT.DB.Select(ManualEscolar.Columns.Pk_ManualEscolar, ManualEscolar.Columns.Titulo, ManualEscolar.Columns.Editora, ManualEscolar.Columns.Isbn, ManualEscolar.Columns.Autores, ManualEscolar.Columns.Codigo, ManualEscolar.Columns.PrecoReferencia, ManualEscolar.Columns.Disciplina, ManualEscolar.Columns.Fk_AnoEscolarRefer, ManualEscolarAnoLetivo.Columns.Fk_EscolaAgrupamento, ManualEscolarAnoLetivo.Columns.AnoLectivo, ManualEscolarAnoLetivo.Columns.UnidadesIniciais, ManualEscolar.Columns.EstaDisponivel, ManualEscolarAnoLetivo.Columns.Profissional, ManualEscolarAnoLetivo.Columns.Recorrente, ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo, ManualEscolarAnoLetivo.Columns.Fk_AnoEscolar, ManualEscolarAnoLetivo.Columns.Preco, ManualEscolarAnoLetivo.Columns.Ativo).From(ManualEscolar.Schema).InnerJoin(ManualEscolarAnoLetivo.Fk_ManualEscolarColumn, ManualEscolar.Pk_ManualEscolarColumn).BuildSqlStatement()
         If lids.Count > 0 Then
             strquery &= "WHERE " & ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo & " IN " & Utils.BuildIN(lids, "")
@@ -771,10 +771,10 @@ Partial Public Class ManuaisGeral
         Dim TabEstados As New EstadoManualCollection()
 
         For Each Estado As EstadoManuais In lestados
-            Dim y As New EstadoManual(Estado.IdEstado)
-            y.Descricao = Estado.Descricao
-            y.Activo = Estado.Activo
-            TabEstados.Add(y)
+            Dim reg As New EstadoManual(Estado.IdEstado)
+            reg.Descricao = Estado.Descricao
+            reg.Activo = Estado.Activo
+            TabEstados.Add(reg)
         Next
 
         TabEstados.BatchSave()
@@ -1437,14 +1437,14 @@ Partial Public Class ManuaisGeral
         Dim TabDistribuicoes As New DistribuicaoManuaisPorEscaloCollection
         For Each d As DistribuicaoManualEscaloes In ldistribuicao
             ' An id of 0 becomes a new row; all rows are written in one batch.
-            Dim y As New DistribuicaoManuaisPorEscalo(d.ID_LigacaoManualEscaloes)
-            y.AnoLectivo = anolectivo
-            y.Fk_Manual = d.IdManual
-            y.EscalaoA = d.EscalaoA
-            y.EscalaoB = d.EscalaoB
-            y.EscalaoPOPHA = d.EscalaoPOPHA
-            y.EscalaoPOPHB = d.EscalaoPOPHB
-            TabDistribuicoes.Add(y)
+            Dim reg As New DistribuicaoManuaisPorEscalo(d.ID_LigacaoManualEscaloes)
+            reg.AnoLectivo = anolectivo
+            reg.Fk_Manual = d.IdManual
+            reg.EscalaoA = d.EscalaoA
+            reg.EscalaoB = d.EscalaoB
+            reg.EscalaoPOPHA = d.EscalaoPOPHA
+            reg.EscalaoPOPHB = d.EscalaoPOPHB
+            TabDistribuicoes.Add(reg)
         Next
         TabDistribuicoes.BatchSave()
 
