@@ -320,11 +320,11 @@ Partial Public Class ManuaisGeral
         strquery &= " ORDER BY " & ManualEscolar.Columns.Titulo & " asc, " & ManualEscolar.Columns.Disciplina & " asc"
         Dim dt As DataTable = SQL.Q(BdItem.IsConnection, strquery)
         DataTables.UnNullify(dt)
-        Dim IdManual As Integer
+        Dim IdManualAnoLetivo As Integer
         For Each rw As DataRow In dt.Rows
-            IdManual = DataRows.Try(rw, ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo, 0)
+            IdManualAnoLetivo = DataRows.Try(rw, ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo, 0)
             If lids.Count > 0 Then
-                If Not lids.Contains(IdManual) Then
+                If Not lids.Contains(IdManualAnoLetivo) Then
                     Continue For
                 End If
             End If
@@ -998,9 +998,9 @@ Partial Public Class ManuaisGeral
         Dim dt As DataTable = SQL.Q(BdItem.IsConnection, strquery)
 
         DataTables.UnNullify(dt)
-        Dim IdManual As Integer
+        Dim IdManualAnoLetivo As Integer
         For Each r As DataRow In dt.Rows
-            IdManual = DataRows.Try(r, ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo, 0)
+            IdManualAnoLetivo = DataRows.Try(r, ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo, 0)
             Dim man As New Manual(DataRows.Try(r, ManualEscolar.Columns.Pk_ManualEscolar, 0), DataRows.Try(Of String)(r, ManualEscolar.Columns.Titulo, ""), DataRows.Try(Of String)(r, ManualEscolar.Columns.Editora, ""), DataRows.Try(Of String)(r, ManualEscolar.Columns.Isbn, ""), DataRows.Try(Of String)(r, ManualEscolar.Columns.Autores, ""), DataRows.Try(Of String)(r, ManualEscolar.Columns.Codigo, ""), DataRows.Try(Of Double)(r, ManualEscolar.Columns.PrecoReferencia, 0), DataRows.Try(Of String)(r, ManualEscolar.Columns.Disciplina, ""), DataRows.Try(r, ManualEscolar.Columns.Fk_AnoEscolarRefer, 0), DataRows.Try(r, ManualEscolarAnoLetivo.Columns.Fk_EscolaAgrupamento, 0), DataRows.Try(r, ManualEscolarAnoLetivo.Columns.AnoLectivo, 0), DataRows.Try(r, ManualEscolarAnoLetivo.Columns.UnidadesIniciais, 0), DataRows.Try(Of Boolean)(r, ManualEscolar.Columns.EstaDisponivel, False), DataRows.Try(r, ManualEscolarAnoLetivo.Columns.Pk_ManualEscolarAnoLetivo, 0), DataRows.Try(Of Boolean)(r, ManualEscolarAnoLetivo.Columns.Profissional, False), DataRows.Try(Of Boolean)(r, ManualEscolarAnoLetivo.Columns.Recorrente, False), DataRows.Try(r, ManualEscolarAnoLetivo.Columns.Fk_AnoEscolar, 0), DataRows.Try(Of Double)(r, ManualEscolarAnoLetivo.Columns.Preco, 0), DataRows.Try(Of Boolean)(r, ManualEscolarAnoLetivo.Columns.Ativo, False))
             rval.Add(man)
 
