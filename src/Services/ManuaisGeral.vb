@@ -1318,19 +1318,19 @@ Partial Public Class ManuaisGeral
 
         Dim nreg As Integer = 0
         Dim Aluno As ManualEscolarAluno
-        Dim num As Integer
+        Dim numRegisto As Integer
         For Each ManualAluno As ManuaisAlunos In lmanuais
             Aluno = New ManualEscolarAluno(ManualAluno.IdManualAluno)
-            num = ManualAluno.NRegisto
+            numRegisto = ManualAluno.NRegisto
             ' New registration numbers count from 1 within this call only and do not continue from
             ' numbers already stored. Example: three rows with NRegisto 0 get 1, 2 and 3; a row
             ' that already has 5 keeps it and does not move the counter.
-            If num = 0 Then
-                num = nreg + 1
-                nreg = num
-                ManualAluno.NRegisto = num
+            If numRegisto = 0 Then
+                numRegisto = nreg + 1
+                nreg = numRegisto
+                ManualAluno.NRegisto = numRegisto
             End If
-            Aluno.NRegisto = num
+            Aluno.NRegisto = numRegisto
             Aluno.Data = ManualAluno.Data
             Aluno.Fk_Candidatura = ManualAluno.IdCandidatura
             Aluno.Fk_ManualEscolarAnoLetivo = ManualAluno.FK_ManualEscolarAnoLetivo
