@@ -918,16 +918,14 @@ Partial Public Class ManuaisGeral
         Dim manfiltrado As List(Of Manual) = ProcuraManuaisIguais(IdManualEscolarAnoLetivo)
         Dim lids As List(Of Integer) = manfiltrado.Select(Function(x) x.ID_ManualEscolarAnoLetivo).Distinct().ToList
 
-        Dim dic As Dictionary(Of Integer, String) = GetAlunosComEstesManuais(lids)
-        Return dic
+        Return GetAlunosComEstesManuais(lids)
     End Function
 
     Public Function DevDadosAlunosComEsteManual(IdManualEscolarAnoLetivo As Integer) As Dictionary(Of Integer, DadosAluno)
         Dim manfiltrado As List(Of Manual) = ProcuraManuaisIguais(IdManualEscolarAnoLetivo)
         Dim lids As List(Of Integer) = manfiltrado.Select(Function(x) x.ID_ManualEscolarAnoLetivo).Distinct().ToList
 
-        Dim dic As Dictionary(Of Integer, DadosAluno) = GetDadosAlunosComEstesManuais(lids)
-        Return dic
+        Return GetDadosAlunosComEstesManuais(lids)
     End Function
 
     ''' <summary>
@@ -1129,11 +1127,9 @@ Partial Public Class ManuaisGeral
     ''' </summary>
     Public Function GetCandidaturasAseComManuais(AnoLetivo As Integer) As List(Of Integer)
 
-        Dim rval As New List(Of Integer)
         Dim dt As DataTable = DALSASE.DB.Select("DISTINCT " & ManualEscolarAluno.Columns.Fk_Candidatura).From(ManualEscolarAluno.Schema).InnerJoin(Candidatura.Pk_CandidaturaColumn, ManualEscolarAluno.Fk_CandidaturaColumn).Where(Candidatura.Columns.AnoLectivo).IsEqualTo(AnoLetivo).ExecuteDataSet().Tables(0)
 
-        rval = DataTables.Distinct(dt, "Fk_Candidatura").ToList
-        Return rval
+        Return DataTables.Distinct(dt, "Fk_Candidatura").ToList
 
     End Function
 
@@ -1428,8 +1424,7 @@ Partial Public Class ManuaisGeral
     ''' Depends on a state whose description is exactly "Novo".
     ''' </summary>
     Public Function TentaEncontrarEstadoNovo() As Integer
-        Dim idestado As Integer = New EstadoManual(EstadoManual.Columns.Descricao, "Novo").Pk_EstadoManual
-        Return idestado
+        Return New EstadoManual(EstadoManual.Columns.Descricao, "Novo").Pk_EstadoManual
     End Function
 
     Public Sub GravaRegistosDistribuicaoManuaisPorEscalao(ldistribuicao As List(Of DistribuicaoManualEscaloes), anolectivo As Integer)
@@ -1497,7 +1492,6 @@ Partial Public Class ManuaisGeral
     ''' with several loans of it appears once, since the dictionary is keyed by student.
     ''' </summary>
     Public Function GetAlunosComEsteManual(IdManualEscolarAnoLetivo As Integer) As Dictionary(Of Integer, String)
-        Dim dic As Dictionary(Of Integer, String)
         Dim dt As DataTable = DALSASE.DB.Select(Candidatura.Columns.Fk_Aluno, Candidatura.Columns.Fk_Turma, Candidatura.Columns.MatriculaLandaRia, Candidatura.Columns.MatriculaCydaNia).From(ManualEscolarAluno.Schema).InnerJoin(Candidatura.Pk_CandidaturaColumn, ManualEscolarAluno.Fk_CandidaturaColumn).Where(ManualEscolarAluno.Columns.Fk_ManualEscolarAnoLetivo).IsEqualTo(IdManualEscolarAnoLetivo).ExecuteDataSet().Tables(0)
         Dim LidsAluno As New List(Of Integer)
         Dim idaluno As Integer
@@ -1511,8 +1505,7 @@ Partial Public Class ManuaisGeral
                 LidsAluno.Add(idaluno)
             Next
         End If
-        dic = GetDicNomeAlunosPorCandidaturas(LidsAluno)
-        Return dic
+        Return GetDicNomeAlunosPorCandidaturas(LidsAluno)
     End Function
 
 End Class
