@@ -62,13 +62,13 @@ Public Class JImportarManuais
 
     Private Sub CreateDataSourceEscolas()
         Me.Cursor = Cursors.WaitCursor
-        Dim sDisciplinas As New Escolas
+        Dim sEscolas As New Escolas
         Me.DTEscolas = New DataTable
 
         Me.DTEscolas.Columns.Add("ID", GetType(System.Int32))
         Me.DTEscolas.Columns.Add("Valor", GetType(String))
 
-        Me.DicEscolas = sDisciplinas.DaDicIdNomeEscolaAgrupamento(True)
+        Me.DicEscolas = sEscolas.DaDicIdNomeEscolaAgrupamento(True)
 
         ' Schools with an empty name are left out of the list.
         For Each P As KeyValuePair(Of Integer, String) In DicEscolas
