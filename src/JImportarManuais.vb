@@ -98,7 +98,7 @@ Public Class JImportarManuais
 
         Dim rowCounter As Integer = 1
         Dim foreItemColor As Color = Color.DimGray
-        For Each f As Models.Manual In Lst
+        For Each manual As Models.Manual In Lst
 
             Dim itemBackColor As Color
             ' Row colours alternate by how many items have already been added. Invalid rows
@@ -118,7 +118,7 @@ Public Class JImportarManuais
             Dim i As New ListViewItem
             foreItemColor = Color.DimGray
 
-            If f.TemCamposInvalidos Then
+            If manual.TemCamposInvalidos Then
                 itemBackColor = Color.Red
                 chkItem.Checked = False
                 chkItem.Enabled = False
@@ -128,11 +128,11 @@ Public Class JImportarManuais
 
             i.SubItems.Add(chkItem)
 
-            i.SubItems.AddRange(New String() {f.Disciplina, f.DescAno, f.ISBN, _
-                                              f.Titulo, f.Editora, f.Autores, f.PrecoStr})
+            i.SubItems.AddRange(New String() {manual.Disciplina, manual.DescAno, manual.ISBN, _
+                                              manual.Titulo, manual.Editora, manual.Autores, manual.PrecoStr})
 
             ' Tag holds the Manual. VerificarVistos and AtivarVistos read it back from there.
-            i.Tag = f
+            i.Tag = manual
             i.BackColor = itemBackColor
 
             i.Font = New System.Drawing.Font(Font, FontStyle.Regular)
