@@ -115,7 +115,7 @@ Public Class JImportarManuais
             chkItem.CheckAlign = ContentAlignment.MiddleCenter
             chkItem.Checked = False
 
-            Dim i As New ListViewItem
+            Dim item As New ListViewItem
             foreItemColor = Color.DimGray
 
             If manual.TemCamposInvalidos Then
@@ -126,20 +126,20 @@ Public Class JImportarManuais
                 foreItemColor = Color.White
             End If
 
-            i.SubItems.Add(chkItem)
+            item.SubItems.Add(chkItem)
 
-            i.SubItems.AddRange(New String() {manual.Disciplina, manual.DescAno, manual.ISBN, _
+            item.SubItems.AddRange(New String() {manual.Disciplina, manual.DescAno, manual.ISBN, _
                                               manual.Titulo, manual.Editora, manual.Autores, manual.PrecoStr})
 
             ' Tag holds the Manual. VerificarVistos and AtivarVistos read it back from there.
-            i.Tag = manual
-            i.BackColor = itemBackColor
+            item.Tag = manual
+            item.BackColor = itemBackColor
 
-            i.Font = New System.Drawing.Font(Font, FontStyle.Regular)
-            i.ForeColor = foreItemColor
+            item.Font = New System.Drawing.Font(Font, FontStyle.Regular)
+            item.ForeColor = foreItemColor
 
-            Me.LV_Manuais.Items.Add(i)
-            i.Update()
+            Me.LV_Manuais.Items.Add(item)
+            item.Update()
 
             rowCounter += 1
         Next
