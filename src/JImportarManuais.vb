@@ -208,10 +208,10 @@ Public Class JImportarManuais
     End Sub
 
     Public Sub ConfirmaImportar()
-        Dim lst As List(Of Models.Manual) = VerificarVistos()
+        Dim manuaisSelecionados As List(Of Models.Manual) = VerificarVistos()
 
         ' Saving needs at least one checked manual and at least one checked school.
-        If lst.Count = 0 Then
+        If manuaisSelecionados.Count = 0 Then
             MyMsg.W("Não há nada a importar")
             Return
         End If
@@ -244,7 +244,7 @@ Public Class JImportarManuais
 
         ' A non-empty return means some records failed. The import log below is saved whether or
         ' not that happens.
-        RegistosGravados = sManuais.SaveManuaisImportados(lst, escolasSelecionadas, isProfissional, ReverterDS, _
+        RegistosGravados = sManuais.SaveManuaisImportados(manuaisSelecionados, escolasSelecionadas, isProfissional, ReverterDS, _
                                                           NomeUtilizadorParaLOGS)
 
 
