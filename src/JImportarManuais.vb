@@ -240,11 +240,11 @@ Public Class JImportarManuais
         dadLog = New Models.DadosLog("", "Importacoes de Manuais", _
                                      nome, arquivo)
 
-        Dim RegistosGravados As String = ""
+        Dim ErrosGravar As String = ""
 
         ' A non-empty return means some records failed. The import log below is saved whether or
         ' not that happens.
-        RegistosGravados = sManuais.SaveManuaisImportados(manuaisSelecionados, escolasSelecionadas, isProfissional, ReverterDS, _
+        ErrosGravar = sManuais.SaveManuaisImportados(manuaisSelecionados, escolasSelecionadas, isProfissional, ReverterDS, _
                                                           NomeUtilizadorParaLOGS)
 
 
@@ -254,8 +254,8 @@ Public Class JImportarManuais
 
         ' On errors the form stays open with Guardado True and Sucesso False. Only a fully clean
         ' save closes and disposes the form.
-        If RegistosGravados <> "" Then
-            Utils.OpenPopupErrosProgressBar(RegistosGravados, "")
+        If ErrosGravar <> "" Then
+            Utils.OpenPopupErrosProgressBar(ErrosGravar, "")
             Me.Guardado = True
             Me.Sucesso = False
             Return
