@@ -278,7 +278,7 @@ Public Class JImportarManuais
 
         Dim TipoExt As String = btn.Tag
         OpenFileDialog1.Title = "Manuais para o Ano Letivo - " & Me.AnoLetivoTexto & " (" & TipoExt & ")"
-        Dim Resultado As DialogResult = OpenFileDialog1.ShowDialog
+        OpenFileDialog1.ShowDialog()
     End Sub
 
     Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
