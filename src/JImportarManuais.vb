@@ -327,7 +327,7 @@ Public Class JImportarManuais
         Catch ex As Exception
             ' Any exception is turned into text in _ErroBarraProgresso, which PreencheLV shows.
             ' The Finally block marks the task finished even after a failure.
-            _ErroBarraProgresso = ex.Message.ToString & vbNewLine & vbNewLine & ex.StackTrace.ToString()
+            _ErroBarraProgresso = ex.Message & vbNewLine & vbNewLine & ex.StackTrace
         Finally
             Me.SetAsyncTaskAsFinished()
         End Try
