@@ -385,11 +385,11 @@ Public Class JImportarManuais
 
         ' For example, "7.º Ano - Matemática" splits into "7" and "Matemática". If the text has no
         ' ".º", the split is retried with "º Ano - ".
-        Dim Aux() As String = {".º Ano - "}
-        Dim AuxArr() As String = Colunas(0).Split(Aux, StringSplitOptions.None)
+        Dim Separador() As String = {".º Ano - "}
+        Dim AuxArr() As String = Colunas(0).Split(Separador, StringSplitOptions.None)
         If AuxArr.Length <> 2 Then
-            Aux = {"º Ano - "}
-            AuxArr = Colunas(0).Split(Aux, StringSplitOptions.None)
+            Separador = {"º Ano - "}
+            AuxArr = Colunas(0).Split(Separador, StringSplitOptions.None)
         End If
 
         If AuxArr.Length <> 2 Then
