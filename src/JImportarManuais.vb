@@ -386,13 +386,13 @@ Public Class JImportarManuais
         ' For example, "7.º Ano - Matemática" splits into "7" and "Matemática". If the text has no
         ' ".º", the split is retried with "º Ano - ".
         Dim Separador() As String = {".º Ano - "}
-        Dim AuxArr() As String = Colunas(0).Split(Separador, StringSplitOptions.None)
-        If AuxArr.Length <> 2 Then
+        Dim Partes() As String = Colunas(0).Split(Separador, StringSplitOptions.None)
+        If Partes.Length <> 2 Then
             Separador = {"º Ano - "}
-            AuxArr = Colunas(0).Split(Separador, StringSplitOptions.None)
+            Partes = Colunas(0).Split(Separador, StringSplitOptions.None)
         End If
 
-        If AuxArr.Length <> 2 Then
+        If Partes.Length <> 2 Then
             Ano = "Desconhecido"
             Disciplina = "Desconhecido"
             Return False
@@ -400,8 +400,8 @@ Public Class JImportarManuais
 
         ' Only the first run of digits is kept as the year. This is the key looked up in
         ' dicAnosIds.
-        Ano = Regex.Match(AuxArr(0), "\d+").Value
-        Disciplina = AuxArr(1).Trim()
+        Ano = Regex.Match(Partes(0), "\d+").Value
+        Disciplina = Partes(1).Trim()
 
         ISBN = Colunas(2)
         Titulo = Colunas(1)
