@@ -596,10 +596,9 @@ Public Class JImportarManuais
     Private Sub LV_Manuais_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LV_Manuais.Click
     End Sub
     Private Function GetEscolasSelecionadas() As List(Of Integer)
-        Dim escolas As Gizmox.WebGUI.Forms.CheckedListBox.CheckedItemCollection = Me.chkLstEscolas.CheckedItems
         Dim lstEscolas As New List(Of Integer)
         Dim IdEscola As Integer
-        For Each e As DataRowView In escolas
+        For Each e As DataRowView In Me.chkLstEscolas.CheckedItems
             ' The first column of DTEscolas is the school ID.
             IdEscola = e.Row.ItemArray(0)
             lstEscolas.Add(IdEscola)
