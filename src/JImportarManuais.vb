@@ -773,7 +773,7 @@ Public Class JImportarManuais
         f.ShowDialog()
     End Sub
 
-    Private Sub JManuaisImportarV2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub JImportarManuais_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         '     #### MANTER ESTE CÓDIGO NO FINAL DO EVENTO LOAD DO FORMULÁRIO  ####
         '#### Definir Botão Gravar para Alerta de Registos por gravar   #### 
         dirtyWarning.SetWarningControl(Me.btGravar)
