@@ -4,13 +4,13 @@ Public Class JAjudaImportarManuais
         ' Without a referrer the request's own address gives the folder.
         Dim url As String = If(Web.HttpContext.Current.Request.UrlReferrer, Web.HttpContext.Current.Request.Url).GetLeftPart(UriPartial.Path)
 
-        Dim existePath As Integer = url.LastIndexOf("/")
+        Dim posUltimaBarra As Integer = url.LastIndexOf("/")
 
-        If existePath < 0 Then
+        If posUltimaBarra < 0 Then
             Exit Sub
         End If
 
-        Dim novoUrl = url.Substring(0, existePath)
+        Dim novoUrl = url.Substring(0, posUltimaBarra)
 
         Dim pdf As String = ""
         If Programa = Services.TipoPrograma.SASE Then
