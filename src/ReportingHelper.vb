@@ -71,15 +71,15 @@ Public Class ReportingHelper
         dt.Rows.Add("", 0, "", Texto)
         dt.AcceptChanges()
 
-        Using ms As New S003_Relatorio_Erros_Simples()
-            ms.Database.Tables(0).SetDataSource(dt)
+        Using relatorio As New S003_Relatorio_Erros_Simples()
+            relatorio.Database.Tables(0).SetDataSource(dt)
             If Trim(Titulo) <> "" Then
                 ' The formula text must be a string literal, hence the single quotes around the
                 ' title.
-                ms.DataDefinition.FormulaFields("Titulo").Text = "'" & Titulo & "'"
+                relatorio.DataDefinition.FormulaFields("Titulo").Text = "'" & Titulo & "'"
             End If
             ' The stream is exported before Using disposes the report.
-            Return ms.ExportToStream(ExportFormatType.PortableDocFormat)
+            Return relatorio.ExportToStream(ExportFormatType.PortableDocFormat)
         End Using
     End Function
 
