@@ -13,7 +13,7 @@ Public Class ReportingHelper
     ''' Uses the current user's session, so it only works while an HTTP request with session state
     ''' is running.
     ''' </summary>
-    Private Shared Property SessionGet(ByVal key As String) As Object
+    Private Shared Property SessionVar(ByVal key As String) As Object
         Get
             Return HttpContext.Current.Session(key)
         End Get
@@ -28,14 +28,14 @@ Public Class ReportingHelper
     ''' </summary>
     Public Shared Property Reporting_GestaoStock_IdManualEscolarAnoLetivo As Integer
         Get
-            If SessionGet("Reporting_GestaoStock_IdManualEscolarAnoLetivo") Is Nothing Then
+            If SessionVar("Reporting_GestaoStock_IdManualEscolarAnoLetivo") Is Nothing Then
                 Return Nothing
             Else
-                Return SessionGet("Reporting_GestaoStock_IdManualEscolarAnoLetivo")
+                Return SessionVar("Reporting_GestaoStock_IdManualEscolarAnoLetivo")
             End If
         End Get
         Set(ByVal value As Integer)
-            SessionGet("Reporting_GestaoStock_IdManualEscolarAnoLetivo") = value
+            SessionVar("Reporting_GestaoStock_IdManualEscolarAnoLetivo") = value
         End Set
     End Property
 
@@ -45,14 +45,14 @@ Public Class ReportingHelper
     ''' </summary>
     Public Shared Property Reporting_TabManuaisEscolares_ListaAnosManuais As List(Of Integer)
         Get
-            If SessionGet("Reporting_TabManuaisEscolares_ListaAnosManuais") Is Nothing Then
+            If SessionVar("Reporting_TabManuaisEscolares_ListaAnosManuais") Is Nothing Then
                 Return New List(Of Integer)
             Else
-                Return SessionGet("Reporting_TabManuaisEscolares_ListaAnosManuais")
+                Return SessionVar("Reporting_TabManuaisEscolares_ListaAnosManuais")
             End If
         End Get
         Set(ByVal value As List(Of Integer))
-            SessionGet("Reporting_TabManuaisEscolares_ListaAnosManuais") = value
+            SessionVar("Reporting_TabManuaisEscolares_ListaAnosManuais") = value
         End Set
     End Property
 
