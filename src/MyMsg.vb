@@ -21,7 +21,7 @@ Public Class MyMsg
 #Region "Mensagens de Aviso"
 #Region "Sem callback"
     Friend Shared Sub W(body As String, subject As String)
-        W(body, subject, CType(Nothing, Action(Of Object, EventArgs)))
+        W(body, subject, Nothing)
     End Sub
 
     Friend Shared Sub W(body As String, closed As Action(Of Object, EventArgs))
@@ -29,17 +29,17 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub W(body As String)
-        W(body, "AVISO", CType(Nothing, Action(Of Object, EventArgs)))
+        W(body, "AVISO", Nothing)
     End Sub
 
     Friend Shared Sub W(body As MyWarnings)
-        W(body.GetDescription(), "AVISO", CType(Nothing, Action(Of Object, EventArgs)))
+        W(body.GetDescription(), "AVISO", Nothing)
     End Sub
 
     Friend Shared Sub W(body As MyWarnings, ParamArray args() As String)
         ' The description is the format string, so args fill its {0}-style placeholders. Extra
         ' args are ignored, and too few for the placeholders throws FormatException.
-        W(String.Format(body.GetDescription(), args), "AVISO", CType(Nothing, Action(Of Object, EventArgs)))
+        W(String.Format(body.GetDescription(), args), "AVISO", Nothing)
     End Sub
 
     Friend Shared Sub W(body As String, subject As String, closed As Action(Of Object, EventArgs))
@@ -66,15 +66,15 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, showCloseButton As Boolean, yes As Action)
-        YN(body, subject, showCloseButton, yes, CType(Nothing, Action))
+        YN(body, subject, showCloseButton, yes, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action)
-        YN(body, "AVISO", showCloseButton, yes, CType(Nothing, Action))
+        YN(body, "AVISO", showCloseButton, yes, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, yes As Action)
-        YN(body, subject, False, yes, CType(Nothing, Action))
+        YN(body, subject, False, yes, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, yes As Action, no As Action)
@@ -82,7 +82,7 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, yes As Action)
-        YN(body, "AVISO", False, yes, CType(Nothing, Action))
+        YN(body, "AVISO", False, yes, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, showCloseButton As Boolean, yes As Action, no As Action)
@@ -106,15 +106,15 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object)
-        YN(body, subject, showCloseButton, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
+        YN(body, subject, showCloseButton, yes, yes_param, Nothing, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object)
-        YN(body, "AVISO", showCloseButton, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
+        YN(body, "AVISO", showCloseButton, yes, yes_param, Nothing, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, yes As Action(Of Object), yes_param As Object)
-        YN(body, subject, False, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
+        YN(body, subject, False, yes, yes_param, Nothing, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, yes As Action(Of Object), yes_param As Object, no As Action(Of Object), no_param As Object)
@@ -122,7 +122,7 @@ Public Class MyMsg
     End Sub
 
     Friend Shared Sub YN(body As String, yes As Action(Of Object), yes_param As Object)
-        YN(body, "AVISO", False, yes, yes_param, CType(Nothing, Action(Of Object)), Nothing)
+        YN(body, "AVISO", False, yes, yes_param, Nothing, Nothing)
     End Sub
 
     Friend Shared Sub YN(body As String, subject As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object, no As Action(Of Object), no_param As Object)
