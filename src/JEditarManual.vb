@@ -175,9 +175,9 @@ Public Class JEditarManual
         ' Removes every subscriber of GravouDados; with none attached it does nothing.
         If GravouDadosEvent Is Nothing Then Exit Sub
 
-        Dim Delegate1 As [Delegate]
-        For Each Delegate1 In GravouDadosEvent.GetInvocationList()
-            RemoveHandler GravouDados, CType(Delegate1, GravouDadosEventHandler)
+        Dim Subscritor As [Delegate]
+        For Each Subscritor In GravouDadosEvent.GetInvocationList()
+            RemoveHandler GravouDados, CType(Subscritor, GravouDadosEventHandler)
         Next
 
     End Sub
