@@ -182,7 +182,7 @@ Public Class JEditarManual
 
     End Sub
 
-    Private Sub JEditarManualV2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub JEditarManual_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.dirtyWarning.SetWarningControl(btGravar)
         Me.dirtyWarning.SetControlsToHandlerWhenDirty(Me)
