@@ -336,11 +336,10 @@ Public Class JEditarManualGeral
 
         ' The copy has ID 0 and keeps the descriptive fields, so saving creates a new school
         ' association instead of changing the original record.
-        Dim m1 As New Models.Manual(0, dto.Titulo, dto.Editora, dto.ISBN, dto.Autores, dto.Codigo, dto.PrecoReferencia, dto.Disciplina, _
+        dto = New Models.Manual(0, dto.Titulo, dto.Editora, dto.ISBN, dto.Autores, dto.Codigo, dto.PrecoReferencia, dto.Disciplina, _
                                    dto.Fk_AnoEscolarRef, 0, dto.AnoLetivo, 0, True, 0, False, False, dto.Fk_AnoEscolar, dto.Preco, True)
 
 
-        dto = m1
         ' Resets the dirty baseline so that switching modes alone does not count as a change.
         dirtyWarning.SetOriginalWarningControlTemplate()
 
