@@ -271,8 +271,8 @@ Public Class JEditarManualGeral
     ''' This is the confirmation callback. It receives the dto passed to MyMsg.YN and keeps the
     ''' previous ISBN for the log text.
     ''' </summary>
-    Private Sub ConfirmarGravar(ByVal Man1 As Object)
-        Dim manual As Models.Manual = Man1
+    Private Sub ConfirmarGravar(ByVal ObjManual As Object)
+        Dim manual As Models.Manual = ObjManual
         Dim Codigoanoescolar As Integer
         Dim Isbn_anterior As String
         Isbn_anterior = manual.ISBN
