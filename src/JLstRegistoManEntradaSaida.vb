@@ -131,8 +131,7 @@ Public Class JLstRegistoManEntradaSaida
         rowLV.SubItems.Add(t)
         rowLV.SubItems.Add(q)
 
-        Dim kint As TextBoxValidation = Utils.PositiveInteger()
-        q.Validator = kint
+        q.Validator = Utils.PositiveInteger()
 
         ' The Tag marks this row as unsaved. btGravar_Click skips every row whose Tag is not a
         ' RegEntradaSaidaMan, so rows loaded by PreencheLV are never re-saved.
