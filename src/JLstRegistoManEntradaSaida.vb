@@ -300,7 +300,7 @@ Public Class JLstRegistoManEntradaSaida
         ' A non-numeric Tag becomes 0, which ConfirmaApagar refuses.
         If IsNumeric(CStr(bt.Tag)) Then idToEl = Convert.ToInt32(bt.Tag)
 
-        MyMsg.YN("Deseja Remover?", New Action(Of Object)(AddressOf ConfirmaApagar), idToEl)
+        MyMsg.YN("Deseja Remover?", AddressOf ConfirmaApagar, idToEl)
 
     End Sub
 
