@@ -270,19 +270,19 @@ Public Class JLstRegistoManEntradaSaida
     ''' Checks run in this order: duplicate date and type for this manual, then zero quantity, then
     ''' save. Returns an empty string on success, otherwise the message to show.
     ''' </summary>
-    Public Function Grava(obj As Models.RegEntradaSaidaMan) As String
+    Public Function Grava(registo As Models.RegEntradaSaidaMan) As String
 
-        If sManuais.ExisteRegistoManualDataN(obj.Data, obj.TipoMov, obj.FK_ManualEscolarAnoLetivo) Then
-            If obj.TipoMov = "Entrada" Then Return "Não pode registar porque já existe um registo de entrada nesta data, " & obj.Data
-            If obj.TipoMov = "Saida" Then Return "Não pode registar porque já existe um registo de saida nesta data, " & obj.Data
+        If sManuais.ExisteRegistoManualDataN(registo.Data, registo.TipoMov, registo.FK_ManualEscolarAnoLetivo) Then
+            If registo.TipoMov = "Entrada" Then Return "Não pode registar porque já existe um registo de entrada nesta data, " & registo.Data
+            If registo.TipoMov = "Saida" Then Return "Não pode registar porque já existe um registo de saida nesta data, " & registo.Data
         End If
 
-        If obj.Quant = 0 Then
+        If registo.Quant = 0 Then
             Return "Quantidade Deve Ser Superior a Zero"
         End If
 
         ' A Nothing result from the service counts as a failed save.
-        If sManuais.GravaRegistoEntradaSaidaManual(obj.Data, obj.TipoMov, obj.Quant, obj.FK_ManualEscolarAnoLetivo) Is Nothing Then
+        If sManuais.GravaRegistoEntradaSaidaManual(registo.Data, registo.TipoMov, registo.Quant, registo.FK_ManualEscolarAnoLetivo) Is Nothing Then
             Return "Erro ao Processar Registo"
         End If
 
