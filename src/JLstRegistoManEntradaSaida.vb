@@ -63,7 +63,7 @@ Public Class JLstRegistoManEntradaSaida
         If ListMovimentos Is Nothing Then Exit Sub
         LV_Movimentos.Items.Clear()
 
-        For Each f As Models.RegEntradaSaidaMan In ListMovimentos
+        For Each registo As Models.RegEntradaSaidaMan In ListMovimentos
 
             ' Rows alternate by their index before adding: rows 0 and 2 are white, rows 1 and 3
             ' are light grey.
@@ -74,14 +74,14 @@ Public Class JLstRegistoManEntradaSaida
             Dim t As TextBox = FormatTextBox(bkcolor)
             Dim q As TextBox = FormatTextBox(bkcolor)
 
-            d.Text = f.Data.ToShortDateString
-            t.Text = f.TipoMov
-            q.Text = f.Quant
+            d.Text = registo.Data.ToShortDateString
+            t.Text = registo.TipoMov
+            q.Text = registo.Quant
 
             Dim btdel As New Button()
             btdel.Text = "X"
             ' RemoverClick reads the primary key from this Tag.
-            btdel.Tag = f.PK_RegistoManual
+            btdel.Tag = registo.PK_RegistoManual
             AddHandler btdel.Click, AddressOf Me.RemoverClick
             btdel.BackColor = Color.White
             btdel.Font = New Font("Tahoma", 6.25!, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
@@ -125,7 +125,7 @@ Public Class JLstRegistoManEntradaSaida
         Dim q As TextBox = FormatTextBox(bkcolor, False)
         q.Text = "0"
         AddHandler q.TextChanged, AddressOf Me.QtChanged
-        Dim f As ManuaisEscolares.Models.RegEntradaSaidaMan = New ManuaisEscolares.Models.RegEntradaSaidaMan(datax, CDbl(q.Text), t.SelectedValue, dto.ID_ManualEscolarAnoLetivo)
+        Dim registo As ManuaisEscolares.Models.RegEntradaSaidaMan = New ManuaisEscolares.Models.RegEntradaSaidaMan(datax, CDbl(q.Text), t.SelectedValue, dto.ID_ManualEscolarAnoLetivo)
 
         rowLV.SubItems.Add(d)
         rowLV.SubItems.Add(t)
@@ -135,7 +135,7 @@ Public Class JLstRegistoManEntradaSaida
 
         ' The Tag marks this row as unsaved. btGravar_Click skips every row whose Tag is not a
         ' RegEntradaSaidaMan, so rows loaded by PreencheLV are never re-saved.
-        rowLV.Tag = f
+        rowLV.Tag = registo
         rowLV.BackColor = bkcolor
         rowLV.ForeColor = Color.DimGray
         rowLV.Font = New Font(Font, FontStyle.Regular)
