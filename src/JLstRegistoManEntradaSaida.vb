@@ -187,13 +187,13 @@ Public Class JLstRegistoManEntradaSaida
         Return txt
     End Function
     Private Sub EditaTextBox(sender As Object, e As EventArgs)
-        Dim rt As TextBox = TryCast(sender, TextBox)
-        If rt Is Nothing Then Exit Sub
+        Dim txt As TextBox = TryCast(sender, TextBox)
+        If txt Is Nothing Then Exit Sub
 
-        rt.BorderColor = Color.Firebrick
-        rt.ReadOnly = False
-        rt.SelectAll()
-        Dim Lstitem As ListViewItem = rt.Tag
+        txt.BorderColor = Color.Firebrick
+        txt.ReadOnly = False
+        txt.SelectAll()
+        Dim Lstitem As ListViewItem = txt.Tag
         LV_Movimentos.SelectedItem = Lstitem
         LV_Movimentos.Update()
 
