@@ -304,9 +304,9 @@ Public Class JLstRegistoManEntradaSaida
 
     End Sub
 
-    Public Sub ConfirmaApagar(id1 As Object)
+    Public Sub ConfirmaApagar(id As Object)
 
-        Dim idToEl As Integer = id1
+        Dim idToEl As Integer = id
 
         ' Only positive IDs are deleted; AlterouDados tells the caller that data changed.
         If idToEl > 0 Then
