@@ -172,7 +172,7 @@ Public Class Utils
     Public Shared Function DaAnoLectivoTexto(ByVal Ano As Integer) As String
         ' Example: 2015 gives "2015/16", the 3rd and 4th characters of the next year. This assumes
         ' a four-digit year.
-        Return Ano & "/" & Mid(CType(Ano, Integer) + 1, 3, 2)
+        Return Ano & "/" & Mid(Ano + 1, 3, 2)
     End Function
 
     Public Shared Sub MostraMessageBox(Mensagem As String, Optional Titulo As String = "AVISO")
