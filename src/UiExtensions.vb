@@ -49,14 +49,14 @@ Public Module UiExtensions
 	End Sub
 
 	<System.Runtime.CompilerServices.Extension> _
-	Public Sub MoveRowAndSelect(DGV As ListView, Origem As Integer, Destino As Integer)
+	Public Sub MoveRowAndSelect(LV As ListView, Origem As Integer, Destino As Integer)
 
 		' Deselects the current item first so the moved item is not selected alongside it.
-		If DGV.SelectedIndex >= 0 Then DGV.Items(DGV.SelectedIndex).Selected = False
-		Dim Aux As ListViewItem = DGV.Items(Origem)
-		DGV.Items.RemoveAt(Origem)
-		DGV.Items.Insert(Destino, Aux)
-		DGV.Items(Destino).Selected = True
+		If LV.SelectedIndex >= 0 Then LV.Items(LV.SelectedIndex).Selected = False
+		Dim Aux As ListViewItem = LV.Items(Origem)
+		LV.Items.RemoveAt(Origem)
+		LV.Items.Insert(Destino, Aux)
+		LV.Items(Destino).Selected = True
 	End Sub
 
 	<System.Runtime.CompilerServices.Extension> _
