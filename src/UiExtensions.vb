@@ -134,9 +134,9 @@ Public Module UiExtensions
 	Public Function SkipCellClick(dg As DataGridView, rowIndex As Integer) As Boolean
 		' Any index outside 0..Count-1, such as -1, causes the click to be skipped.
 		Dim rowNotExists = Not rowIndex.IsBetween(0, dg.Rows.Count - 1)
-		Dim rowIsNot = dg.CurrentRow Is Nothing
+		Dim noCurrentRow = dg.CurrentRow Is Nothing
 		Dim gridEmpty = dg.Rows.Count = 0
-		Return rowNotExists OrElse rowIsNot OrElse gridEmpty
+		Return rowNotExists OrElse noCurrentRow OrElse gridEmpty
 	End Function
 
 	''' <summary>
