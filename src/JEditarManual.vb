@@ -34,8 +34,6 @@ Public Class JEditarManual
 
         Me.dto = dto
 
-        Dim AnoTexto As String = ""
-
         Prog = Programa
         Me.TipoUtilizadorProgramaGalmelio = TipoUtilizadorProgramaGalmelio
 
@@ -54,11 +52,6 @@ Public Class JEditarManual
         Me.txtCodigo.Text = dto.Codigo
         Me.chkAtivo.Checked = dto.Ativo
 
-        AnoTexto = DcAnos.[Try](dto.Fk_AnoEscolar, "")
-
-        If dto.Profissional Then AnoTexto += "-PROF"
-        If dto.Recorrente Then AnoTexto += "-REC"
-
         Me.txtAnoRef.Text = DcAnos.[Try](dto.Fk_AnoEscolarRef, "")
 
         Me.txtEscola.Text = DcEscolas.[Try](dto.IDEscola, "")
@@ -75,8 +68,6 @@ Public Class JEditarManual
     End Sub
 
     Private Sub PreencheCmbAnos()
-
-        Dim sEscolas As New Services.Escolas
 
         Dim sAnos As New Services.AnosEscolares
         Dim DtAnos As New DataTable
@@ -128,8 +119,6 @@ Public Class JEditarManual
         If dto.IDEscola = 0 Then
             Exit Sub
         End If
-
-        Dim s As New Services.ManuaisGeral
 
         dto.Preco = Me.txtPreco.Text
         dto.Ativo = Me.chkAtivo.Checked

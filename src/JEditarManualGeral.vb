@@ -153,10 +153,6 @@ Public Class JEditarManualGeral
             Exit Sub
         End If
 
-        Dim manuaisGeral As New ManuaisGeral
-
-        Dim NovoIdEscola As Integer = Me.cmbEscola.SelectedValue
-        Dim NovoAnoEscolar As Integer = manuaisGeral.DevIdAnoPeloCodigo(Me.cmbAno.SelectedValue)
         Dim NovoCodigoAno As Integer = Me.cmbAno.SelectedValue
 
         Dim ISBNEscolhido As String = Me.txtISBN.Text

@@ -96,7 +96,6 @@ Public Class JImportarManuais
 
         '.### 2-» Criar Items na Listview.
 
-        Dim rowCounter As Integer = 1
         Dim foreItemColor As Color = Color.DimGray
         For Each manual As Models.Manual In Lst
 
@@ -140,8 +139,6 @@ Public Class JImportarManuais
 
             Me.LV_Manuais.Items.Add(item)
             item.Update()
-
-            rowCounter += 1
         Next
 
         If Lst.Count = 0 Then
