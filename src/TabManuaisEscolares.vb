@@ -372,7 +372,7 @@ Public Class TabManuaisEscolares
         RaiseEvent RefrescarMovimentosStock()
     End Sub
 
-    Private Sub btRefrescar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btEstados.Click
+    Private Sub btEstados_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btEstados.Click
         Dim JConfEstadosManuais As New JConfEstadosManuais
         JConfEstadosManuais.PopulateForm(DadosInfoJan.AnoLetivo, DadosInfoJan.AnoEconomico, DadosInfoJan.IP, DadosInfoJan.Username)
         JConfEstadosManuais.ShowDialog()
