@@ -497,11 +497,11 @@ Public Class TabManuaisEscolares
 
         For Each r In listaManuais
             row_Tex_Cores = New List(Of ManageExcel.PretyXLS.Cell)
-            Dim esc, prof, ativo As String
-            esc = "Não"
+            Dim rec, prof, ativo As String
+            rec = "Não"
             prof = "Não"
             ativo = "Não"
-            If r.Recorrente Then esc = "Sim"
+            If r.Recorrente Then rec = "Sim"
             If r.Profissional Then prof = "Sim"
             If r.Ativo Then ativo = "Sim"
 
@@ -519,8 +519,8 @@ Public Class TabManuaisEscolares
             row_Tex_Cores.Add(New ManageExcel.PretyXLS.Cell(DicEscolas.Try(r.IDEscola, ""), 1, 64, NPOI.SS.UserModel.HorizontalAlignment.General))
             row_Tex_Cores.Add(New ManageExcel.PretyXLS.Cell(ativo, 1, 64, NPOI.SS.UserModel.HorizontalAlignment.General))
             row_Tex_Cores.Add(New ManageExcel.PretyXLS.Cell(prof, 1, 64, NPOI.SS.UserModel.HorizontalAlignment.General))
-            ' esc holds Recorrente, matching the "Recorrente" header.
-            row_Tex_Cores.Add(New ManageExcel.PretyXLS.Cell(esc, 1, 64, NPOI.SS.UserModel.HorizontalAlignment.General))
+            ' rec holds Recorrente, matching the "Recorrente" header.
+            row_Tex_Cores.Add(New ManageExcel.PretyXLS.Cell(rec, 1, 64, NPOI.SS.UserModel.HorizontalAlignment.General))
             row_Tex_Cores.Add(New ManageExcel.PretyXLS.Cell(Stock, 1, 64, NPOI.SS.UserModel.HorizontalAlignment.General))
             sClass.AddRow(row_Tex_Cores.ToArray(), 10, 0)
         Next
