@@ -568,10 +568,10 @@ Public Class TabManuaisEscolares
     ''' </summary>
     Public Sub ProcuraExpandeLinha(ByVal Man As Models.Manual)
         For Each litem As ListViewItem In LV_ManuaisEsc.Items
-            Dim tmp As Models.Manual = TryCast(litem.Tag, Models.Manual)
-            If tmp Is Nothing Then Continue For
-            If tmp.ISBN = Man.ISBN And tmp.Fk_AnoEscolarRef = Man.Fk_AnoEscolarRef Then
-                Expande(litem, tmp)
+            Dim MLinha As Models.Manual = TryCast(litem.Tag, Models.Manual)
+            If MLinha Is Nothing Then Continue For
+            If MLinha.ISBN = Man.ISBN And MLinha.Fk_AnoEscolarRef = Man.Fk_AnoEscolarRef Then
+                Expande(litem, MLinha)
                 litem.Selected = True
                 Exit For
             End If
