@@ -412,8 +412,7 @@ Public Class TabManuaisEscolares
 
         ' Reloads only when the import saved. The message is shown only on success.
         If jan.Guardado Then
-            Dim msg As String = "Importação Concluida."
-            If jan.Sucesso Then MyMsg.W(msg)
+            If jan.Sucesso Then MyMsg.W("Importação Concluida.")
             PopulateForm(DadosInfoJan)
             FillLV(FiltrarManuais)
         End If
@@ -452,8 +451,7 @@ Public Class TabManuaisEscolares
         If jan Is Nothing Then Exit Sub
 
         If jan.Gravou Then
-            Dim bytes As Byte() = CriarExcel(jan.Opcao)
-            Me.SendFile(bytes, "Manuais" & ".xls", GalmelioMais.Core.Shared.DownloadContentType.excel)
+            Me.SendFile(CriarExcel(jan.Opcao), "Manuais" & ".xls", GalmelioMais.Core.Shared.DownloadContentType.excel)
         End If
 
     End Sub
@@ -556,8 +554,7 @@ Public Class TabManuaisEscolares
         txtProcDisciplina.Left = txtProcTitulo.Right + 3
         txtProcDisciplina.Width = Me.cDisciplina.Width
         chkAtivos.Left = txtProcDisciplina.Right + 10
-        Dim w As Integer = LV_ManuaisEsc.DisplayRectangle.Width
-        cVazio.Width = w - (cTitulo.Width + cDisciplina.Width + cISBN.Width + cAno.Width + cStock.Width)
+        cVazio.Width = LV_ManuaisEsc.DisplayRectangle.Width - (cTitulo.Width + cDisciplina.Width + cISBN.Width + cAno.Width + cStock.Width)
     End Sub
 
 
