@@ -52,7 +52,6 @@ Public Class SubTabManuais
                 If Me.loadedStock = True Then
                     Exit Sub
                 End If
-                Dim DadosInfoJan2 As New Models.DadosInformativosJanela(DadosInfoJan.Prog, DadosInfoJan.IP, DadosInfoJan.Username, DadosInfoJan.TipoUtilizadorProgramaGalmelio, DadosInfoJan.AnoLetivo, DadosInfoJan.AnoLetivoTexto, DadosInfoJan.AnoEconomico, Nothing, Nothing)
                 MovimentosStockManuais1.PopulateForm(DadosInfoJan.AnoLetivo)
                 Me.loadedStock = True
         End Select
