@@ -168,8 +168,7 @@ Public Class GrupoManuaisControl
   End Sub
 
   Private Sub ApagaManualUnico(ByVal Bt As Button)
-    Dim Bt_ As Button = Bt
-    If (Bt_ Is Nothing) Then Exit Sub
+    If (Bt Is Nothing) Then Exit Sub
 
     Dim LVI As ListViewItem = TryCast(Bt.Tag, ListViewItem)
     If (LVI Is Nothing) Then Exit Sub
