@@ -214,8 +214,8 @@ Public Class GrupoManuaisControl
         SB.AppendLine()
         SB.AppendLine("Lista de Alunos:")
 
-        For Each Key As DadosAluno In DicAlunos.Values
-          SB.AppendLine("Nº Processo: " & CStr(Key.NumeroProcessoInt) & ", Nome: " & Key.Nome)
+        For Each Aluno As DadosAluno In DicAlunos.Values
+          SB.AppendLine("Nº Processo: " & CStr(Aluno.NumeroProcessoInt) & ", Nome: " & Aluno.Nome)
         Next
 
         Return SB.ToString
