@@ -67,8 +67,8 @@ Public Class GrupoManuaisControl
     Me.LV_ManuaisEsc.Items.Clear()
 
     For Each U As Manual In Lista
-      Dim AnoLetivo As Int32
-      Dim AnoLetivoSTR As String
+      Dim AnoCompletoProximo As Int32
+      Dim AnoLetivoAbreviado As String
       ' The item starts with no text, so each SubItems.Add below fills the next column. The adds
       ' must keep the designer's column order: Ativo, Ano Letivo, Ano, Escola, Preço, Stock,
       ' Editar, Remover.
@@ -114,15 +114,15 @@ Public Class GrupoManuaisControl
 
       ' The second year of the school-year label is shortened to two digits when it has four, so
       ' 2023 shows as "2023/24".
-      AnoLetivo = U.AnoLetivo + 1
-      AnoLetivoSTR = AnoLetivo
+      AnoCompletoProximo = U.AnoLetivo + 1
+      AnoLetivoAbreviado = AnoCompletoProximo
 
-      If AnoLetivoSTR.Length = 4 Then
-        AnoLetivoSTR = AnoLetivoSTR.Substring(2, 2)
+      If AnoLetivoAbreviado.Length = 4 Then
+        AnoLetivoAbreviado = AnoLetivoAbreviado.Substring(2, 2)
       End If
 
       IT.SubItems.Add(Chk)
-      IT.SubItems.Add(CStr(U.AnoLetivo) + "/" + AnoLetivoSTR)
+      IT.SubItems.Add(CStr(U.AnoLetivo) + "/" + AnoLetivoAbreviado)
       IT.SubItems.Add(AnoEscolar)
       IT.SubItems.Add(Escola)
       IT.SubItems.Add(CStr(U.Preco))
