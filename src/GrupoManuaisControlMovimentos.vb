@@ -30,8 +30,8 @@ Public Class GrupoManuaisControlMovimentos
         For Each dto As Models.Manual In Lista
             Dim drv As String() = {}
             Dim li As New ListViewItem(drv)
-            Dim tmpCBAvailable_1 As New CheckBox
-            With tmpCBAvailable_1
+            Dim ChkAtivo As New CheckBox
+            With ChkAtivo
                 .BorderColor = Color.Transparent
                 .CheckAlign = ContentAlignment.MiddleCenter
                 .Enabled = False
@@ -65,7 +65,7 @@ Public Class GrupoManuaisControlMovimentos
             End If
 
 
-            li.SubItems.Add(tmpCBAvailable_1)
+            li.SubItems.Add(ChkAtivo)
             li.SubItems.Add(dto.AnoLetivo & "/" & AnoLetivoAbreviado)
             li.SubItems.Add(NomeAnoEscolar)
             li.SubItems.Add(NomeEscola)
@@ -79,7 +79,7 @@ Public Class GrupoManuaisControlMovimentos
             li.ForeColor = Drawing.Color.DimGray
             li.Font = New Drawing.Font(Me.Font, FontStyle.Regular)
             LV_ManuaisEsc.Items.Add(li)
-            tmpCBAvailable_1.Checked = dto.Ativo
+            ChkAtivo.Checked = dto.Ativo
             li.Update()
             ' associação
             btnRegistos.Tag = li
