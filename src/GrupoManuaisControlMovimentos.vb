@@ -28,8 +28,7 @@ Public Class GrupoManuaisControlMovimentos
         LV_ManuaisEsc.Items.Clear()
 
         For Each dto As Models.Manual In Lista
-            Dim drv As String() = {}
-            Dim li As New ListViewItem(drv)
+            Dim li As New ListViewItem(New String() {})
             Dim ChkAtivo As New CheckBox
             With ChkAtivo
                 .BorderColor = Color.Transparent
