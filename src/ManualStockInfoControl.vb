@@ -32,9 +32,7 @@ Public Class ManualStockInfoControl
     LV_Movimentos.Items.Clear()
     For i As Integer = 0 To Dto.Count - 1
       Dim vItem As New ListViewItem(New String() {Dto.Item(i).NomeAlunoOuDescricao, CStr(Dto.Item(i).QtEntrada), CStr(Dto.Item(i).QtSaida)})
-      Dim forcolor As System.Drawing.Color = Drawing.Color.DimGray
-
-      vItem.ForeColor = forcolor
+      vItem.ForeColor = Drawing.Color.DimGray
       vItem.Font = New Drawing.Font(Font, FontStyle.Regular)
       Me.LV_Movimentos.Items.Add(vItem)
       vItem.Update()
