@@ -117,9 +117,7 @@ Public Class MovimentosStockManuais
     End Sub
 
     Private Sub FiltrarManuais(ByVal Disciplina As String, ByVal Ano As Integer, ByVal Escola As Integer, ByVal Titulo As String)
-        Dim LT As List(Of Models.ManuaisAgrupados.InfoGrupo) = Nothing
-        LT = GrupoManuais.Filtrar(Disciplina, Ano, Escola, Titulo)
-        Me.FillLV(LT)
+        Me.FillLV(GrupoManuais.Filtrar(Disciplina, Ano, Escola, Titulo))
     End Sub
 
     Private Sub FillLV(ByVal GrupoManuais As List(Of Models.ManuaisAgrupados.InfoGrupo))
@@ -151,9 +149,7 @@ Public Class MovimentosStockManuais
 
         Dim Lv2 As Gizmox.WebGUI.Forms.ListViewItem = New Gizmox.WebGUI.Forms.ListViewItem(New String() {})
 
-        Const Escola As String = ""
-
-        Dim descEscola As String = Dictionaries.Try(Me.DicEscolas, r.LinhaPrincipal.IDEscola, Escola)
+        Dim descEscola As String = Dictionaries.Try(Me.DicEscolas, r.LinhaPrincipal.IDEscola, "")
         Dim DescAno As String = Dictionaries.Try(Me.DicAnosEscolares, r.LinhaPrincipal.Fk_AnoEscolar, "")
 
         Dim GroupControl As New GrupoManuaisControlMovimentos
