@@ -144,8 +144,8 @@ Public Class MovimentosStockManuais
 
     Private Sub AddRow(ByVal r As Models.ManuaisAgrupados.InfoGrupo)
         ' Rows alternate colours, with even positions white.
-        Dim LinhaYELLOW As Boolean = (Me.LV_Manuais.Items.Count Mod 2 = 0)
-        Dim NewColor As Color = If(LinhaYELLOW, Color.White, Color.FromArgb(240, 240, 240))
+        Dim LinhaPar As Boolean = (Me.LV_Manuais.Items.Count Mod 2 = 0)
+        Dim NewColor As Color = If(LinhaPar, Color.White, Color.FromArgb(240, 240, 240))
 
         Dim Lv2 As Gizmox.WebGUI.Forms.ListViewItem = New Gizmox.WebGUI.Forms.ListViewItem(New String() {})
 
@@ -360,8 +360,8 @@ Public Class MovimentosStockManuais
         Dim lv As New Gizmox.WebGUI.Forms.ListViewItem
 
         For Each KV_Registo As KeyValuePair(Of Date, List(Of InfoManuaisStock)) In dic
-            Dim LinhaYELLOW As Boolean = (Me.LV_Stock.Items.Count Mod 2 = 0)
-            Dim NewColor As Color = If(LinhaYELLOW, Color.White, Color.FromArgb(240, 240, 240))
+            Dim LinhaPar As Boolean = (Me.LV_Stock.Items.Count Mod 2 = 0)
+            Dim NewColor As Color = If(LinhaPar, Color.White, Color.FromArgb(240, 240, 240))
 
             lv = New Gizmox.WebGUI.Forms.ListViewItem
 
