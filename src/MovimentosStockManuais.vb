@@ -147,7 +147,7 @@ Public Class MovimentosStockManuais
         Dim LinhaPar As Boolean = (Me.LV_Manuais.Items.Count Mod 2 = 0)
         Dim NewColor As Color = If(LinhaPar, Color.White, Color.FromArgb(240, 240, 240))
 
-        Dim Lv2 As Gizmox.WebGUI.Forms.ListViewItem = New Gizmox.WebGUI.Forms.ListViewItem(New String() {})
+        Dim LinhaGrupo As Gizmox.WebGUI.Forms.ListViewItem = New Gizmox.WebGUI.Forms.ListViewItem(New String() {})
 
         Dim descEscola As String = Dictionaries.Try(Me.DicEscolas, r.LinhaPrincipal.IDEscola, "")
         Dim DescAno As String = Dictionaries.Try(Me.DicAnosEscolares, r.LinhaPrincipal.Fk_AnoEscolar, "")
@@ -165,22 +165,22 @@ Public Class MovimentosStockManuais
 
         ' Stays hidden until Expande toggles it.
         GroupControl.Visible = False
-        Lv2 = Me.LV_Manuais.Items.Add(GroupControl, r.LinhaPrincipal.Disciplina)
-        Lv2.SubItems.AddRange({r.LinhaPrincipal.ISBN, DescAno, r.LinhaPrincipal.Titulo, CStr(r.GetTotalStock)})
-        Lv2.ToolTipText = r.LinhaPrincipal.Titulo & vbNewLine & r.LinhaPrincipal.Disciplina & TooltipAnos
+        LinhaGrupo = Me.LV_Manuais.Items.Add(GroupControl, r.LinhaPrincipal.Disciplina)
+        LinhaGrupo.SubItems.AddRange({r.LinhaPrincipal.ISBN, DescAno, r.LinhaPrincipal.Titulo, CStr(r.GetTotalStock)})
+        LinhaGrupo.ToolTipText = r.LinhaPrincipal.Titulo & vbNewLine & r.LinhaPrincipal.Disciplina & TooltipAnos
 
         'Preenche SubGrupo
         GroupControl.PopulateForm(r.LinhaPrincipal.IDManual, r.ListaManuais, Me.DicEscolas, Me.DicAnosEscolares, True)
-        GroupControl.Item = Lv2
+        GroupControl.Item = LinhaGrupo
         GroupControl.ColunaItem = Me.cQtStock.Index
 
         ' LV_Manuais_Click and MostralMovimentosGlobal cast this Tag back to InfoGrupo.
-        Lv2.Tag = r
+        LinhaGrupo.Tag = r
 
-        Lv2.BackColor = NewColor
-        Lv2.ForeColor = Color.DimGray
-        Lv2.Font = New Drawing.Font(Font, FontStyle.Regular)
-        Lv2.Update()
+        LinhaGrupo.BackColor = NewColor
+        LinhaGrupo.ForeColor = Color.DimGray
+        LinhaGrupo.Font = New Drawing.Font(Font, FontStyle.Regular)
+        LinhaGrupo.Update()
     End Sub
 
     Public Sub MostrarMovimentos(ByVal sender As Object, ByVal e As System.EventArgs)
