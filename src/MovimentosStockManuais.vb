@@ -83,9 +83,9 @@ Public Class MovimentosStockManuais
         GrupoManuais = New Models.ManuaisAgrupados(LTManuais)
         GrupoManuais.AgrupaManuaisISBN_Ano(Me.AnoLetivo)
 
-        ' This local shadows the AnoLetivo field. Here it holds the school-year id from
-        ' CmbAnoEscolar, while the field holds the academic year used for grouping.
-        Dim AnoLetivo As Integer
+        ' IdAnoEscolar holds the school-year id from CmbAnoEscolar, while the AnoLetivo field
+        ' holds the academic year used for grouping.
+        Dim IdAnoEscolar As Integer
         Dim IdEscola As Integer = 0
         If Me.CmbEscola.Items.Count > 0 Then
             ' The ID column holds strings, so SelectedValue is converted to Integer here. The
@@ -93,9 +93,9 @@ Public Class MovimentosStockManuais
             IdEscola = Me.CmbEscola.SelectedValue
         End If
         If Me.CmbAnoEscolar.Items.Count > 0 Then
-            AnoLetivo = Me.CmbAnoEscolar.SelectedValue
+            IdAnoEscolar = Me.CmbAnoEscolar.SelectedValue
         Else
-            AnoLetivo = 0
+            IdAnoEscolar = 0
         End If
 
         Dim Disciplina As String = ""
@@ -104,7 +104,7 @@ Public Class MovimentosStockManuais
             Disciplina = Me.CmbDisciplina.Text
         End If
 
-        Me.FiltrarManuais(Disciplina, AnoLetivo, IdEscola, txtManual.Text)
+        Me.FiltrarManuais(Disciplina, IdAnoEscolar, IdEscola, txtManual.Text)
 
     End Sub
 
