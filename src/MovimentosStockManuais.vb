@@ -319,13 +319,13 @@ Public Class MovimentosStockManuais
         DicEscolas = (From x In DicEscolas Order By x.Value).ToDictionary(Function(x) x.Key, Function(x) x.Value)
 
         For Each man As ManuaisEscolares.Models.Manual In Me.LTManuais
-            Dim EscTmp As String = ""
+            Dim NomeEscola As String = ""
             If DicEscolas.ContainsKey(man.IDEscola) = True Then
-                EscTmp = DicEscolas.Item(man.IDEscola)
+                NomeEscola = DicEscolas.Item(man.IDEscola)
             End If
             With DT.Rows
                 ' A school missing from DicEscolas still gets a row, with an empty name.
-                .Add(man.IDEscola, EscTmp)
+                .Add(man.IDEscola, NomeEscola)
             End With
         Next
 
